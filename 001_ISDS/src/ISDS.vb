@@ -292,7 +292,7 @@ Public Class Crypt
         memstr.Close()
         crystr.Close()
 
-        Return Text.Encoding.UTF8.GetString(plaintext)
+        Return Text.Encoding.UTF8.GetString(plaintext).TrimEnd(ChrW(0))
 
 
     End Function

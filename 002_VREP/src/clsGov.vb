@@ -22,7 +22,7 @@ Public Class clsGov
         '****************************************************************************
         ' Doplneno 20140106
         ' Kontrola zda neprisla chyba pri komunikaci s aplikaci (napr. ve spisce)
-        g_ResultNameSpace.AddNamespace("gov", _XMLResult.DocumentElement.Attributes.Item("xmlns").Value)
+        g_ResultNameSpace.AddNamespace("gov", _XMLResult.DocumentElement.Attributes("xmlns").Value)
         ' An error number in the answer decides between Error.xml and OK.xml in the ISDS-<Id>
         ' folder.
         If IsNothing(Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Number")) Then
@@ -44,7 +44,7 @@ Public Class clsGov
     Public Sub New(ByVal p_GovEnvelope As String)
         g_XMLEnvelope.LoadXml(p_GovEnvelope)
         g_NameSpace = New Xml.XmlNamespaceManager(g_XMLEnvelope.NameTable)
-        g_NameSpace.AddNamespace("gov", g_XMLEnvelope.DocumentElement.Attributes.Item("xmlns").Value)
+        g_NameSpace.AddNamespace("gov", g_XMLEnvelope.DocumentElement.Attributes("xmlns").Value)
         _Result = False
     End Sub
 
@@ -68,7 +68,7 @@ Public Class clsGov
     End Function
 
     Public Function Gov_AttributesGet(ByVal p_Xpath As String, ByVal p_Attribut As String) As String
-        Return _XMLResult.SelectSingleNode("gov:" & p_Xpath.Replace("/", "/gov:"), g_ResultNameSpace).Attributes.Item(p_Attribut).Value
+        Return _XMLResult.SelectSingleNode("gov:" & p_Xpath.Replace("/", "/gov:"), g_ResultNameSpace).Attributes(p_Attribut).Value
     End Function
 
     Public Sub Gov_XML(ByVal p_Xpath As String, ByRef p_XML As Xml.XmlElement)
@@ -90,7 +90,7 @@ Public Class clsGov
         ' The result document is replaced, so the namespace manager is rebuilt from its root
         ' xmlns. A root without xmlns throws.
         g_ResultNameSpace = New Xml.XmlNamespaceManager(_XMLResult.NameTable)
-        g_ResultNameSpace.AddNamespace("gov", _XMLResult.DocumentElement.Attributes.Item("xmlns").Value)
+        g_ResultNameSpace.AddNamespace("gov", _XMLResult.DocumentElement.Attributes("xmlns").Value)
         _CorrelationId = Gov_ParamsGet("GovTalkMessage/Header/MessageDetails/CorrelationID")
         _ResponseURL = Gov_ParamsGet("GovTalkMessage/Header/MessageDetails/ResponseEndPoint")
         _Qualifier = Gov_ParamsGet("GovTalkMessage/Header/MessageDetails/Qualifier")
@@ -253,10 +253,10 @@ Public Class CSSZ_VREP
         If _Job <> "PodaniHPN" Then
             ' Prefixed HPN files declare xmlns:ns0, and the others use a default namespace mapped
             ' to "cssz".
-            If IsNothing(_InXML.DocumentElement.Attributes.Item("xmlns")) Then
-                _NameSpace.AddNamespace("ns0", _InXML.DocumentElement.Attributes.Item("xmlns:ns0").Value)
+            If IsNothing(_InXML.DocumentElement.Attributes("xmlns")) Then
+                _NameSpace.AddNamespace("ns0", _InXML.DocumentElement.Attributes("xmlns:ns0").Value)
             Else
-                _NameSpace.AddNamespace("cssz", _InXML.DocumentElement.Attributes.Item("xmlns").Value)
+                _NameSpace.AddNamespace("cssz", _InXML.DocumentElement.Attributes("xmlns").Value)
             End If
             _Job = _InXML.DocumentElement.Name
             Try
@@ -282,7 +282,7 @@ Public Class CSSZ_VREP
         _InData = p_InXML
         _CSSZEnvelope.LoadXml(p_CSSZEnvelope)
         g_NameSpace = New Xml.XmlNamespaceManager(_CSSZEnvelope.NameTable)
-        g_NameSpace.AddNamespace("cssz", _CSSZEnvelope.DocumentElement.Attributes.Item("xmlns").Value)
+        g_NameSpace.AddNamespace("cssz", _CSSZEnvelope.DocumentElement.Attributes("xmlns").Value)
         ' Without a signing certificate the envelope is loaded but Signature and Body are left as
         ' they are. Encryption also needs p_Sifra.
         If Not p_Podpis Is Nothing Then
@@ -312,7 +312,7 @@ Public Class CSSZ_VREP
     End Function
 
     Public Sub CSSZ_Attribute(ByVal p_Xpath As String, ByVal p_Attrinute As String, ByVal p_Value As String)
-        _CSSZEnvelope.SelectSingleNode("cssz:" & p_Xpath.Replace("/", "/cssz:"), g_NameSpace).Attributes.Item(p_Attrinute).Value = p_Value
+        _CSSZEnvelope.SelectSingleNode("cssz:" & p_Xpath.Replace("/", "/cssz:"), g_NameSpace).Attributes(p_Attrinute).Value = p_Value
     End Sub
 
     Public Function CSSZ_Get_Elements(ByVal p_Xpath As String) As Xml.XmlElement

@@ -550,7 +550,7 @@ Public Class frmSend
         Timer.Enabled = False
         ' Before the stored Time, only the countdown is shown and nothing is fetched.
         If frmMain._XMLApp.GetAttribut("Time") >= Now Then
-            StatusLabel.Text = My.Resources.StatusWait.Replace("{0}", DateDiff(DateInterval.Second, Now, frmMain._XMLApp.GetAttribut("Time")))
+            StatusLabel.Text = My.Resources.StatusWait.Replace("{0}", DateDiff(DateInterval.Second, Now, CDate(frmMain._XMLApp.GetAttribut("Time"))))
         Else
             If radISDS.Checked Then
                 'Přes datovou schránku

@@ -1,0 +1,19 @@
+#!/usr/bin/env bash
+# Builds and starts the tray program under Mono on an Xvfb display with a system tray.
+#   ./start.sh                          the program (bin/Vrep.exe)
+#   ./start.sh install [STATUS_FILE]    the updater, as frmMain_FormClosed starts it: beside
+#                                       Vrep.exe, with "exe path,status file" (default Install.XML)
+cd "$(dirname "$0")"
+mkdir -p "$HOME/.config/.mono/certs/My"   # Mono's user store My, which frmMain_Load opens as existing
+dotnet build VREP.slnx -nologo -v q || exit 1
+export DISPLAY=${DISPLAY:-:5} MONO_IOMAP=all
+if [ ! -e "/tmp/.X11-unix/X${DISPLAY#:}" ]; then
+    Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 &
+    sleep 1
+    trayer --edge bottom --align right --widthtype pixel --width 100 --height 24 >/dev/null 2>&1 &
+fi
+if [ "${1:-}" = install ]; then
+    cp bin/PelvoVexInstall/PelvoVexInstall.exe bin/
+    exec mono bin/PelvoVexInstall.exe "$PWD/bin/Vrep.exe,${2:-Install.XML}"
+fi
+exec mono bin/Vrep.exe
