@@ -1,12 +1,14 @@
 #!/usr/bin/env bash
-# Builds and starts the tray program under Mono on an Xvfb display with a system tray.
+# Builds and starts the tray program under Mono on an Xvfb display with a system tray, with the
+# stand-in servers of stubs/ as its internet (http_proxy, https_proxy).
 #   ./start.sh                          the program (bin/Vrep.exe)
 #   ./start.sh install [STATUS_FILE]    the updater, as frmMain_FormClosed starts it: beside
 #                                       Vrep.exe, with "exe path,status file" (default Install.XML)
 cd "$(dirname "$0")"
 mkdir -p "$HOME/.config/.mono/certs/My"   # Mono's user store My, which frmMain_Load opens as existing
 dotnet build VREP.slnx -nologo -v q || exit 1
-export DISPLAY=${DISPLAY:-:5} MONO_IOMAP=all
+bash stubs/start.sh || exit 1
+export DISPLAY=${DISPLAY:-:5} MONO_IOMAP=all http_proxy=http://127.0.0.1:${STUB_PORT:-3128} https_proxy=http://127.0.0.1:${STUB_PORT:-3128}
 if [ ! -e "/tmp/.X11-unix/X${DISPLAY#:}" ]; then
     Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 &
     sleep 1

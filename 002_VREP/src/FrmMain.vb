@@ -122,7 +122,7 @@ Public Class frmMain
                 Dim oW As New System.IO.FileSystemWatcher
 
                 aWatcher(INDX) = oW
-                oW.Path = oNODE.InnerText & "\VREP"
+                oW.Path = Path.Combine(oNODE.InnerText, "VREP")
                 oW.Filter = "*.EKO"
                 AddHandler oW.Created, AddressOf CreateFile
 
