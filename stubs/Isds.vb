@@ -35,9 +35,6 @@ Public Module Isds
         {"edyadmh", "Revírní bratrská pokladna"}, {"5ffu6xk", "Česká správa sociálního zabezpečení"},
         {"9tsaf6s", "Česká správa sociálního zabezpečení - test"}}
     Private ReadOnly g_CsszBoxes() As String = {"5ffu6xk", "9tsaf6s"}
-    ' Root element of each CSSZ form (in the namespace http://schemas.cssz.cz/<root>) and its GovTalk class.
-    Private ReadOnly g_Forms As New Dictionary(Of String, String) From {
-        {"RELDP", "CSSZ_RELDP"}, {"NEMPRI", "CSSZ_NEM_PRI"}, {"ONZ", "CSSZ_ONZ"}, {"pvpoj", "CSSZ_PVPOJ"}, {"PodaniHPN", "CSSZ_HPN"}}
     Private ReadOnly g_Messages As New List(Of Message)
     Private g_LastId As Integer = 1000
 
@@ -121,22 +118,19 @@ Public Module Isds
     ''' <summary>The CSSZ's answer to a form: a GovTalk message, with GovTalkErrors when the file is
     ''' no CSSZ form.</summary>
     Private Sub AnswerAsCssz(p_Form As Message)
-        Dim cRoot As String = ""
+        Dim cErrorText As String = Cssz.Check(p_Form.Files(0).Content)
+        Dim cClass As String = "CSSZ"
         Try
             Dim oForm As New XmlDocument
             oForm.LoadXml(Encoding.UTF8.GetString(p_Form.Files(0).Content))
-            If oForm.DocumentElement.NamespaceURI = "http://schemas.cssz.cz/" & oForm.DocumentElement.LocalName Then cRoot = oForm.DocumentElement.LocalName
-        Catch ex As Exception
+            cClass = Cssz.FormClass(oForm.DocumentElement.LocalName)
+        Catch ex As XmlException
         End Try
-        Dim cClass As String = If(g_Forms.ContainsKey(cRoot), g_Forms(cRoot), "CSSZ")
-        Dim cResult As String
+        Dim cResult As String = "<ProcessingResult><Status>OK</Status></ProcessingResult>"
         Dim cErrors As String = ""
-        If g_Forms.ContainsKey(cRoot) Then
-            cResult = "<ProcessingResult><Status>OK</Status></ProcessingResult>"
-        Else
-            Dim cText As String = "Soubor není podání, které ČSSZ přijímá."
-            cErrors = "<GovTalkErrors><Error><RaisedBy>Application</RaisedBy><Number>3001</Number><Type>business</Type><Text>" & Esc(cText) & "</Text></Error></GovTalkErrors>"
-            cResult = "<ProcessingResult><Status>ERROR</Status><Error><Text>" & Esc(cText) & "</Text></Error></ProcessingResult>"
+        If cErrorText <> "" Then
+            cErrors = "<GovTalkErrors><Error><RaisedBy>Application</RaisedBy><Number>3001</Number><Type>business</Type><Text>" & Esc(cErrorText) & "</Text></Error></GovTalkErrors>"
+            cResult = "<ProcessingResult><Status>ERROR</Status><Error><Text>" & Esc(cErrorText) & "</Text></Error></ProcessingResult>"
         End If
         Dim cAnswer As String = "<?xml version=""1.0"" encoding=""utf-8""?><GovTalkMessage xmlns=""" & GOV & """><EnvelopeVersion>2.0</EnvelopeVersion><Header><MessageDetails>" &
             "<Class>" & cClass & "</Class><Qualifier>response</Qualifier><Function>submit</Function><CorrelationID>" & p_Form.Id & "</CorrelationID>" &

@@ -1,8 +1,8 @@
 ' Stand-in for the internet as the program sees it: an HTTP proxy (http_proxy and https_proxy point
 ' at it) that answers plain requests ("GET http://host/path") itself and, for "CONNECT host:443",
 ' speaks TLS with a self-signed certificate naming the hosts below, then answers the requests inside
-' the tunnel. Each outside server is a module of this program: Vendor (the vendor's site) and Isds
-' (the data-box service).
+' the tunnel. Each outside server is a module of this program: Vendor (the vendor's site), Isds
+' (the data-box service) and Cssz (the CSSZ's VREP gateway).
 '
 '   Stubs.exe PORT CERT_DIR [--box login:password:box id:user name]...
 '
@@ -107,6 +107,8 @@ Public Module Server
                     Return Vendor.Handle(p_Req)
                 Case "ws1.mojedatovaschranka.cz", "ws1.czebox.cz"
                     Return Isds.Handle(p_Req)
+                Case "vrep1.cssz.cz", "vrep2.cssz.cz", "vrep1-t.cssz.cz", "vrep2-t.cssz.cz"
+                    Return Cssz.Handle(p_Req)
             End Select
             Return New Response(404, "text/plain", "no stand-in for " & p_Req.Host)
         Catch ex As Exception

@@ -14,10 +14,23 @@ pfx() { # name subject [extensions]
     openssl pkcs12 -export -in $DIR/$1.pem -inkey $DIR/$1.key -out $DIR/$1.pfx -passout pass:stub \
         -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1
 }
-HOSTS="www.vendor.example ws1.mojedatovaschranka.cz ws1.czebox.cz"
+HOSTS="www.vendor.example ws1.mojedatovaschranka.cz ws1.czebox.cz vrep1.cssz.cz vrep2.cssz.cz vrep1-t.cssz.cz vrep2-t.cssz.cz"
+[ "$(cat $DIR/proxy.hosts 2>/dev/null)" = "$HOSTS" ] || rm -f $DIR/proxy.pfx
+echo "$HOSTS" > $DIR/proxy.hosts
 pfx proxy "stand-ins" "subjectAltName=$(printf 'DNS:%s,' $HOSTS | sed 's/,$//')"
 pfx sifra "SIFRA stand-in"
 pfx isds "ISDS stand-in"
+# The user's signing certificate, valid since two days ago (the tray menu offers those valid today),
+# issued by a CA of its own and put with its private key into Mono's user store My; user.pfx is the
+# same for choosing a certificate file in frmSend.
+if [ ! -f $DIR/user.pfx ]; then
+    makecert -r -n "CN=Stand-in CA" -sv $DIR/ca.pvk -b 01/01/2025 -e 01/01/2035 -cy authority $DIR/ca.cer >/dev/null
+    makecert -n "CN=Jan Novák, O=Firma s.r.o." -ic $DIR/ca.cer -iv $DIR/ca.pvk -sv $DIR/user.pvk -cy end \
+        -b "$(date -d '2 days ago' +%m/%d/%Y)" -e "$(date -d '+2 years' +%m/%d/%Y)" -p12 $DIR/user.pfx stub $DIR/user.cer >/dev/null
+    openssl pkcs12 -in $DIR/user.pfx -passin pass:stub -nokeys -clcerts | openssl x509 -outform der -out $DIR/user.cer
+    certmgr -add -c My $DIR/user.cer >/dev/null
+    certmgr -importKey -p stub My $DIR/user.pfx >/dev/null
+fi
 cert-sync --quiet --user $DIR/proxy.pem >/dev/null
 pkill -f "Stubs.exe $PORT " 2>/dev/null
 mono ../bin/stubs/Stubs.exe $PORT "$PWD/$DIR" --box firma01:Heslo123a:f1rm4ab:"Jan Novák" --box firma02:Heslo456b:f2rm5cd:"Eva Malá" "$@" > $DIR/stubs-$PORT.log 2>&1 &

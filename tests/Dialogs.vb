@@ -2,7 +2,9 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Answers the message boxes that the code under test shows on this thread, and keeps their texts.
+''' Answers the message boxes that the code under test shows on this thread, and keeps their texts;
+''' another modal form is accepted (AcceptButton) when the answer is OK, else cancelled or closed,
+''' and its title kept.
 ''' </summary>
 Public Class Dialogs
     Implements IDisposable
@@ -29,6 +31,15 @@ Public Class Dialogs
             If oText IsNot Nothing AndAlso oForm.Visible AndAlso oForm.DialogResult = DialogResult.None Then
                 Texts.Add(CStr(oText.GetValue(oForm)))
                 oForm.DialogResult = g_Answer
+            ElseIf oText Is Nothing AndAlso oForm.Modal AndAlso oForm.Visible AndAlso Not Texts.Contains(oForm.Text & "#" & oForm.GetHashCode()) Then
+                Texts.Add(oForm.Text & "#" & oForm.GetHashCode())
+                If g_Answer = DialogResult.OK AndAlso oForm.AcceptButton IsNot Nothing Then
+                    oForm.AcceptButton.PerformClick()
+                ElseIf oForm.CancelButton IsNot Nothing Then
+                    oForm.CancelButton.PerformClick()
+                Else
+                    oForm.Close()
+                End If
             End If
         Next
     End Sub

@@ -130,6 +130,7 @@ Public Class clsGov
                     ' CorrelationID. Reporting acknowledgement makes the caller schedule a poll
                     ' instead of treating the answer as an error.
                     VREP.frmMain._XMLApp.SetAttribut("Id", _NoveID)
+                    VREP.frmMain._XMLApp.SetCurrentNode("//App/Portal/CorrelationId", "Id", _NoveID)
                     _Qualifier = "acknowledgement"
                     Return True
                 End If
