@@ -2,12 +2,13 @@
 ' at it) that answers plain requests ("GET http://host/path") itself and, for "CONNECT host:443",
 ' speaks TLS with a self-signed certificate naming the hosts below, then answers the requests inside
 ' the tunnel. Each outside server is a module of this program: Vendor (the vendor's site), Isds
-' (the data-box service) and Cssz (the CSSZ's VREP gateway).
+' (the data-box service), Cssz (the CSSZ's VREP gateway) and Portals (the health insurers' portals).
 '
-'   Stubs.exe PORT CERT_DIR [--box login:password:box id:user name]...
+'   Stubs.exe PORT CERT_DIR [--box login:password:box id:user name]... [--zpmv pin:password:icz:ico]...
 '
 ' CERT_DIR holds proxy.pfx (the TLS certificate), sifra.pfx (the CSSZ encryption certificate with
-' its key) and isds.pfx (the data-box service's signing certificate), all with the password "stub".
+' its key), isds.pfx (the data-box service's signing certificate), portal.pfx (the portals' signing
+' certificate) and user.pfx (the user's certificate), all with the password "stub".
 Imports System.Net
 Imports System.Net.Security
 Imports System.Net.Sockets
@@ -63,6 +64,7 @@ Public Module Server
         CertDir = p_Args(1)
         For I As Integer = 2 To p_Args.Length - 2
             If p_Args(I) = "--box" Then Isds.AddLogin(p_Args(I + 1))
+            If p_Args(I) = "--zpmv" Then Portals.AddZpmv(p_Args(I + 1))
         Next
         g_TlsCert = LoadPfx("proxy.pfx")
         Dim oListener As New TcpListener(IPAddress.Loopback, nPort)
@@ -109,6 +111,8 @@ Public Module Server
                     Return Isds.Handle(p_Req)
                 Case "vrep1.cssz.cz", "vrep2.cssz.cz", "vrep1-t.cssz.cz", "vrep2-t.cssz.cz"
                     Return Cssz.Handle(p_Req)
+                Case "portal.vzp.cz", "portal.vozp.cz", "portalz.cpzp.cz", "portal.ozp.cz", "portal.zpskoda.cz", "eforms.zpmvcr.cz", "portal.rbp-zp.cz", "portal.zpma.cz", "mportal.mediazp.cz"
+                    Return Portals.Handle(p_Req)
             End Select
             Return New Response(404, "text/plain", "no stand-in for " & p_Req.Host)
         Catch ex As Exception

@@ -14,12 +14,15 @@ pfx() { # name subject [extensions]
     openssl pkcs12 -export -in $DIR/$1.pem -inkey $DIR/$1.key -out $DIR/$1.pfx -passout pass:stub \
         -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1
 }
-HOSTS="www.vendor.example ws1.mojedatovaschranka.cz ws1.czebox.cz vrep1.cssz.cz vrep2.cssz.cz vrep1-t.cssz.cz vrep2-t.cssz.cz"
+HOSTS="www.vendor.example ws1.mojedatovaschranka.cz ws1.czebox.cz vrep1.cssz.cz vrep2.cssz.cz vrep1-t.cssz.cz vrep2-t.cssz.cz
+    portal.vzp.cz portal.vozp.cz portalz.cpzp.cz portal.ozp.cz portal.zpskoda.cz eforms.zpmvcr.cz portal.rbp-zp.cz
+    portal.zpma.cz mportal.mediazp.cz"
 [ "$(cat $DIR/proxy.hosts 2>/dev/null)" = "$HOSTS" ] || rm -f $DIR/proxy.pfx
 echo "$HOSTS" > $DIR/proxy.hosts
 pfx proxy "stand-ins" "subjectAltName=$(printf 'DNS:%s,' $HOSTS | sed 's/,$//')"
 pfx sifra "SIFRA stand-in"
 pfx isds "ISDS stand-in"
+pfx portal "Portal stand-in"
 # The user's signing certificate, valid since two days ago (the tray menu offers those valid today),
 # issued by a CA of its own and put with its private key into Mono's user store My; user.pfx is the
 # same for choosing a certificate file in frmSend.
@@ -33,6 +36,7 @@ if [ ! -f $DIR/user.pfx ]; then
 fi
 cert-sync --quiet --user $DIR/proxy.pem >/dev/null
 pkill -f "Stubs.exe $PORT " 2>/dev/null
-mono ../bin/stubs/Stubs.exe $PORT "$PWD/$DIR" --box firma01:Heslo123a:f1rm4ab:"Jan Novák" --box firma02:Heslo456b:f2rm5cd:"Eva Malá" "$@" > $DIR/stubs-$PORT.log 2>&1 &
+mono ../bin/stubs/Stubs.exe $PORT "$PWD/$DIR" --box firma01:Heslo123a:f1rm4ab:"Jan Novák" --box firma02:Heslo456b:f2rm5cd:"Eva Malá" \
+    --zpmv 12345678:Heslo789c:23457001:12345678 "$@" > $DIR/stubs-$PORT.log 2>&1 &
 for i in $(seq 50); do grep -q listening $DIR/stubs-$PORT.log 2>/dev/null && exit 0; sleep 0.2; done
 cat $DIR/stubs-$PORT.log; exit 1

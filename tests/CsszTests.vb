@@ -12,7 +12,7 @@ Imports System.Xml
 Public Class CsszTests
     Private Const TEST_ICO As String = "9999910749"
 
-    Private Shared ReadOnly Property Main As VREP.frmMain
+    Friend Shared ReadOnly Property Main As VREP.frmMain
         Get
             Return VREP.My.MyProject.Forms.frmMain
         End Get
@@ -25,12 +25,12 @@ Public Class CsszTests
         Main.oSIFRA = New X509Certificate2(New WebClient().DownloadData(VREP.My.Resources.Resources.URLSifra))
     End Sub
 
-    Private Shared Sub Run(p_Method As String, ParamArray p_Args() As Object)
+    Friend Shared Sub Run(p_Method As String, ParamArray p_Args() As Object)
         Main.GetType().GetMethod(p_Method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, p_Args)
         Main.Timer.Enabled = False
     End Sub
 
-    Private Shared Function UserCertificate() As X509Certificate2
+    Friend Shared Function UserCertificate() As X509Certificate2
         Dim oStore As New X509Store(StoreName.My, StoreLocation.CurrentUser)
         oStore.Open(OpenFlags.ReadOnly)
         Return oStore.Certificates.Find(X509FindType.FindBySubjectName, "Jan Novák", False)(0)
@@ -114,32 +114,6 @@ Public Class CsszTests
         Assert.Equal(0, Pending().Count)
     End Sub
 
-    ''' <summary>A gateway that answers one request with the given GovTalk message; gives its URL.</summary>
-    Private Shared Function Gateway(p_Answer As String) As String
-        Dim oListener As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        oListener.Start()
-        Dim oThread As New Threading.Thread(
-            Sub()
-                Using oClient As Sockets.TcpClient = oListener.AcceptTcpClient(), oReader As New StreamReader(oClient.GetStream())
-                    Dim nLength As Integer = 0
-                    Dim cLine As String = oReader.ReadLine()
-                    Do While cLine <> ""
-                        If cLine.StartsWith("Content-Length:", StringComparison.OrdinalIgnoreCase) Then nLength = CInt(cLine.Substring(15))
-                        cLine = oReader.ReadLine()
-                    Loop
-                    oReader.ReadBlock(New Char(nLength - 1) {}, 0, nLength)
-                    Dim aBody() As Byte = Text.Encoding.UTF8.GetBytes(p_Answer)
-                    Dim aHead() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: text/xml" & vbCrLf & "Content-Length: " & aBody.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
-                    oClient.GetStream().Write(aHead, 0, aHead.Length)
-                    oClient.GetStream().Write(aBody, 0, aBody.Length)
-                End Using
-                oListener.Stop()
-            End Sub)
-        oThread.IsBackground = True
-        oThread.Start()
-        Return "http://127.0.0.1:" & CType(oListener.LocalEndpoint, IPEndPoint).Port & "/"
-    End Function
-
     Private Shared Function ErrorAnswer(p_Id As String, p_Number As String, p_Text As String) As String
         Return "<GovTalkMessage xmlns=""http://www.govtalk.gov.uk/CM/envelope""><Header><MessageDetails><Class>CSSZ_RELDP</Class><Qualifier>error</Qualifier>" &
                "<CorrelationID>" & p_Id & "</CorrelationID><ResponseEndPoint PollInterval=""10"">https://vrep1-t.cssz.cz/VREP/poll</ResponseEndPoint></MessageDetails></Header>" &
@@ -149,7 +123,7 @@ Public Class CsszTests
     Private Shared Function Polled(p_Answer As String, p_Id As String) As Boolean
         Directory.CreateDirectory(Folder(p_Id))
         File.WriteAllText(Folder(p_Id) & "Data.xml", "<RELDP />")
-        Main._XMLApp.AddAttributes("App/Portal", "CorrelationId", {{"Id", p_Id}, {"URL", Gateway(p_Answer)}, {"Time", Now.AddMinutes(-1).ToString},
+        Main._XMLApp.AddAttributes("App/Portal", "CorrelationId", {{"Id", p_Id}, {"URL", Gateway.Serve(p_Answer)}, {"Time", Now.AddMinutes(-1).ToString},
                                    {"Class", "CSSZ_RELDP"}, {"ICO", TEST_ICO}, {"Action", "Poll"}})
         Return New VREP.clsGov(VREP.My.Resources.Resources.Submission_poll).Response(p_Id)
     End Function

@@ -10,6 +10,7 @@ Public Class Dialogs
     Implements IDisposable
 
     Public ReadOnly Texts As New List(Of String)
+    Public ReadOnly Captions As New List(Of String)
     Private ReadOnly g_Answer As DialogResult
     Private WithEvents g_Timer As New Timer With {.Interval = 50}
 
@@ -30,6 +31,7 @@ Public Class Dialogs
             Dim oText As FieldInfo = oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If oText IsNot Nothing AndAlso oForm.Visible AndAlso oForm.DialogResult = DialogResult.None Then
                 Texts.Add(CStr(oText.GetValue(oForm)))
+                Captions.Add(oForm.Text)
                 oForm.DialogResult = g_Answer
             ElseIf oText Is Nothing AndAlso oForm.Modal AndAlso oForm.Visible AndAlso Not Texts.Contains(oForm.Text & "#" & oForm.GetHashCode()) Then
                 Texts.Add(oForm.Text & "#" & oForm.GetHashCode())

@@ -76,6 +76,18 @@ Public Class frmSend
                 g_Action = 4
             End If
             g_File = Path.GetDirectoryName(p_IniFile) & "\" & cdata(1)
+            ' The first line names the insurer by its code (ZP column 1); ZPMV's login and password
+            ' may follow on lines 3 and 4.
+            For g_ID_ZP = 0 To ZP.GetUpperBound(0)
+                If ZP(g_ID_ZP, 1) = cdata(0).Trim Then Exit For
+            Next
+            If cdata.Length > 3 Then
+                cmbISDS.Text = cdata(2)
+                txtPasword.Text = cdata(3)
+            End If
+            g_IniFile = p_IniFile
+            g_CERTIFIKAT = p_Cert
+            g_ISCertifikat = Not IsNothing(p_Cert)
             Return True
         End If
         g_SendPoj = False
@@ -116,7 +128,7 @@ Public Class frmSend
 
     End Sub
     Private Function Send_ZP() As Boolean
-        Dim oSESE As clsPORTAL = New clsPORTAL(Me.ZP(g_ID_ZP, 4), cmbISDS.SelectedItem.Trim, txtPasword.Text.Trim)        'Test pod nazvem uctu
+        Dim oSESE As clsPORTAL = New clsPORTAL(Me.ZP(g_ID_ZP, 4), cmbISDS.Text.Trim, txtPasword.Text.Trim)        'Test pod nazvem uctu
         Dim oKOM As clsKOMUNIKACE = New clsKOMUNIKACE(Me.ZP(g_ID_ZP, 1), Me.ZP(g_ID_ZP, 4), Me.ZP(g_ID_ZP, 3), oSESE.cZADOST)
         If (Not oKOM.gbInitialized) OrElse (Me.ZP(g_ID_ZP, 4) = PORTALY.ZPMV And oKOM.oSessionXML Is Nothing) Then
             'Nastala chyba při připojení k portálu, chvilkový nedostupnost??
@@ -301,7 +313,14 @@ Public Class frmSend
         End If
     End Sub
     Private Sub SEND_POJ()
-
+        Povol(False, False)
+        StatusLabel.Text = My.Resources.StatusOdesilam
+        If Send_ZP() Then
+            Me.RESULT = "Ok"
+        Else
+            Me.RESULT = String.Format(My.Resources.PodaniKomunikaceErr, Me.ZP(g_ID_ZP, 3))
+        End If
+        Me.Close()
     End Sub
     Private Sub SEND_CSSZ()
         Dim oCSSZ As CSSZ_VREP
