@@ -5,6 +5,7 @@
 ' (the data-box service), Cssz (the CSSZ's VREP gateway) and Portals (the health insurers' portals).
 '
 '   Stubs.exe PORT CERT_DIR [--box login:password:box id:user name]... [--zpmv pin:password:icz:ico]...
+'              [--update channel=build folder]...
 '
 ' CERT_DIR holds proxy.pfx (the TLS certificate), sifra.pfx (the CSSZ encryption certificate with
 ' its key), isds.pfx (the data-box service's signing certificate), portal.pfx (the portals' signing
@@ -65,6 +66,7 @@ Public Module Server
         For I As Integer = 2 To p_Args.Length - 2
             If p_Args(I) = "--box" Then Isds.AddLogin(p_Args(I + 1))
             If p_Args(I) = "--zpmv" Then Portals.AddZpmv(p_Args(I + 1))
+            If p_Args(I) = "--update" Then Vendor.AddUpdate(p_Args(I + 1))
         Next
         g_TlsCert = LoadPfx("proxy.pfx")
         Dim oListener As New TcpListener(IPAddress.Loopback, nPort)

@@ -26,6 +26,7 @@ Public Class PortalTests
     End Function
 
     Private Shared Function Sent(p_Request As String) As String()
+        If Directory.Exists(VREP.CESTY.CommonData & "VYSLEDKY") Then Directory.Delete(VREP.CESTY.CommonData & "VYSLEDKY", True)
         Dim aBefore() As String = Results()
         CsszTests.Main._Certifikat = CsszTests.UserCertificate()
         Using New Dialogs

@@ -11,13 +11,16 @@ fi
 export STUB_PORT=3129 http_proxy=http://127.0.0.1:3129 https_proxy=http://127.0.0.1:3129 no_proxy=127.0.0.1
 bash stubs/start.sh --zpmv 12345678:Heslo789c:23457001:12345678 --box vzp01:Vzp12345:i48ae3q:"Všeobecná zdravotní pojišťovna" --box cssz01:Cssz1234:9tsaf6s:"Česká správa sociálního zabezpečení" || exit 1
 RUNNER=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)
-MONO_IOMAP=all mono "$RUNNER" tests/bin/Debug/net48/VREP.Tests.dll -noshadow -xml tests/bin/results.xml | tee tests/bin/results.txt
-CODE=$?
+rm -f tests/bin/results.xml
+MONO_IOMAP=all mono "$RUNNER" tests/bin/Debug/net48/VREP.Tests.dll -noshadow -noappdomain -xml tests/bin/results.xml | tee tests/bin/results.txt
 pkill -f "Stubs.exe 3129 "
 python3 - <<'PY'
-import xml.etree.ElementTree as ET
+import os, xml.etree.ElementTree as ET
+if not os.path.exists("tests/bin/results.xml"):
+    print("0 passed, 1 failed")
+    raise SystemExit(1)
 a = ET.parse("tests/bin/results.xml").getroot().find("assembly")
 print(f"{int(a.get('passed'))} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed")
-raise SystemExit(int(a.get('total')) == 0)
+raise SystemExit(int(a.get('total')) == 0 or int(a.get('failed')) + int(a.get('errors', 0)) > 0)
 PY
-[ $? -eq 0 ] && exit $CODE || exit 1
+# The verdict is the results file's: Mono may still crash after it, finalizing the tray icon.

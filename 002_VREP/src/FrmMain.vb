@@ -321,7 +321,7 @@ Public Class frmMain
                 oWEB.DownloadFile("http://" & My.Settings.cDownloadUrl & Application.ProductName & "\INSTALL.XML", CESTY.CESTY.Temp & "Install.xml")
 
                 Dim oXML As New XmlDocument
-                oXML.Load(CESTY.CESTY.Temp & "INSTALL.XML")
+                oXML.Load(CESTY.CESTY.Temp & "Install.xml")
 
                 Dim aVerision() As String = oXML.SelectSingleNode("Instalation").Attributes("Version").Value.Split(".")
                 Dim aVerAPP() As String = Application.ProductVersion.Split(".")
@@ -340,7 +340,7 @@ Public Class frmMain
                     If Not Directory.Exists(CESTY.CESTY.AppPath & "\install") Then
                         Directory.CreateDirectory(CESTY.CESTY.AppPath & "\install")
                     End If
-                    File.Copy(CESTY.CESTY.Temp & "install\PelvoVexInstall.Exe", CESTY.CESTY.AppPath & "\PelvoVexInstall.Exe", True)
+                    File.Copy(CESTY.CESTY.Temp & "INSTALL\PelvoVexInstall.exe", CESTY.CESTY.AppPath & "\PelvoVexInstall.exe", True)
 
                     For Each oFILE As String In Directory.EnumerateFiles(CESTY.CESTY.Temp & "INSTALL\")
                         If Path.GetFileName(oFILE).ToUpper <> "PELVOVEXINSTALL.EXE" Then
@@ -348,7 +348,7 @@ Public Class frmMain
                         End If
                     Next
 
-                    File.Copy(CESTY.CESTY.Temp & "INSTALL.XML", CESTY.CESTY.AppPath & "\INSTALL.XML", True)
+                    File.Copy(CESTY.CESTY.Temp & "Install.xml", CESTY.CESTY.AppPath & "\Install.XML", True)
 
                     NotifyIcon.ShowBalloonTip(5000, My.Resources.Hlavicka, "Je k dispozici nová verze programu!", ToolTipIcon.Info)
 
@@ -419,7 +419,7 @@ Public Class frmMain
         If File.Exists(CESTY.CESTY.AppPath + "\PelvoVexInstall.exe") Then
             If File.Exists(CESTY.CESTY.AppPath + "\Install.XML") Then
                 Dim cProcess As Process = Process.GetCurrentProcess
-                Process.Start(CESTY.CESTY.AppPath + "\PelvoVexInstall.exe", cProcess.MainModule.FileName + ",Install.XML")
+                Process.Start(CESTY.CESTY.AppPath + "\PelvoVexInstall.exe", Application.ExecutablePath + ",Install.XML")
             End If
         End If
 
