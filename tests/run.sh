@@ -3,13 +3,18 @@
 set -o pipefail
 cd "$(dirname "$0")/.."
 dotnet build VREP.slnx -nologo -v q || exit 1
+# The update that the vendor's stand-in offers: the same program built as a newer version.
+for P in 002_VREP/src/VREP.vbproj 002_VREP/PelvoVexInstall/PelvoVexInstall.vbproj; do
+    dotnet build $P -nologo -v q -p:Version=1.0.0.1 -p:OutputPath="$PWD/bin/update/" >/dev/null || exit 1
+done
 # The forms need a display; the data-box and other jobs need the stand-ins, with logins of their own.
 if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:98
     [ -e /tmp/.X11-unix/X98 ] || { Xvfb :98 -screen 0 1024x768x24 >/dev/null 2>&1 & sleep 1; }
 fi
 export STUB_PORT=3129 http_proxy=http://127.0.0.1:3129 https_proxy=http://127.0.0.1:3129 no_proxy=127.0.0.1
-bash stubs/start.sh --zpmv 12345678:Heslo789c:23457001:12345678 --box vzp01:Vzp12345:i48ae3q:"Všeobecná zdravotní pojišťovna" --box cssz01:Cssz1234:9tsaf6s:"Česká správa sociálního zabezpečení" || exit 1
+bash stubs/start.sh --zpmv 12345678:Heslo789c:23457001:12345678 --box vzp01:Vzp12345:i48ae3q:"Všeobecná zdravotní pojišťovna" --box cssz01:Cssz1234:9tsaf6s:"Česká správa sociálního zabezpečení" \
+    --update "download=$PWD/bin/update" || exit 1
 RUNNER=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)
 rm -f tests/bin/results.xml
 MONO_IOMAP=all mono "$RUNNER" tests/bin/Debug/net48/VREP.Tests.dll -noshadow -noappdomain -xml tests/bin/results.xml | tee tests/bin/results.txt

@@ -366,7 +366,7 @@ Public Class frmMain
 
                     End Using
 
-                    Me.Close()
+                    Me.Invoke(New MethodInvoker(AddressOf Close))
                     End
                 Else
                     If Not p_Silent Then
