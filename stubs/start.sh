@@ -1,12 +1,13 @@
 #!/usr/bin/env bash
 # Starts the stand-in servers (bin/stubs/Stubs.exe) in the background on 127.0.0.1:${STUB_PORT:-3128}
-# after making their certificates once (stubs/run/) and giving the TLS one to Mono's trust store.
+# after making their certificates once (in one folder of the user's, so that every checkout
+# agrees with the user's certificate store) and giving the TLS one to Mono's trust store.
 # The callers then export http_proxy and https_proxy=http://127.0.0.1:$STUB_PORT.
 # Box logins: login:password:box id:user name, the first the default one of the README. The update
 # offered is the program's own build (bin/) unless the caller gives --update download=<folder>.
 cd "$(dirname "$0")"
 PORT=${STUB_PORT:-3128}
-DIR=run
+DIR="${XDG_DATA_HOME:-$HOME/.local/share}/vrep-stubs"
 mkdir -p $DIR
 pfx() { # name subject [extensions]
     [ -f $DIR/$1.pfx ] && return
@@ -32,12 +33,12 @@ if [ ! -f $DIR/user.pfx ]; then
     makecert -n "CN=Jan Novák, O=Firma s.r.o." -ic $DIR/ca.cer -iv $DIR/ca.pvk -sv $DIR/user.pvk -cy end \
         -b "$(date -d '2 days ago' +%m/%d/%Y)" -e "$(date -d '+2 years' +%m/%d/%Y)" -p12 $DIR/user.pfx stub $DIR/user.cer >/dev/null
     openssl pkcs12 -in $DIR/user.pfx -passin pass:stub -nokeys -clcerts | openssl x509 -outform der -out $DIR/user.cer
-    certmgr -add -c My $DIR/user.cer >/dev/null
-    certmgr -importKey -p stub My $DIR/user.pfx >/dev/null
+    # Mono's certmgr takes an argument starting with "/" for an option: the files go by relative name.
+    (cd "$DIR" && certmgr -add -c My user.cer >/dev/null && certmgr -importKey -c -p stub My user.pfx >/dev/null)
 fi
 cert-sync --quiet --user $DIR/proxy.pem >/dev/null
 pkill -f "Stubs.exe $PORT " 2>/dev/null
-mono ../bin/stubs/Stubs.exe $PORT "$PWD/$DIR" --box firma01:Heslo123a:f1rm4ab:"Jan Novák" --box firma02:Heslo456b:f2rm5cd:"Eva Malá" \
+mono ../bin/stubs/Stubs.exe $PORT "$DIR" --box firma01:Heslo123a:f1rm4ab:"Jan Novák" --box firma02:Heslo456b:f2rm5cd:"Eva Malá" \
     --zpmv 12345678:Heslo789c:23457001:12345678 --update download="$(cd .. && pwd)/bin" "$@" > $DIR/stubs-$PORT.log 2>&1 &
 for i in $(seq 50); do grep -q listening $DIR/stubs-$PORT.log 2>/dev/null && exit 0; sleep 0.2; done
 cat $DIR/stubs-$PORT.log; exit 1

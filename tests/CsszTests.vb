@@ -33,7 +33,7 @@ Public Class CsszTests
     Friend Shared Function UserCertificate() As X509Certificate2
         Dim oStore As New X509Store(StoreName.My, StoreLocation.CurrentUser)
         oStore.Open(OpenFlags.ReadOnly)
-        Return oStore.Certificates.Find(X509FindType.FindBySubjectName, "Jan Novák", False)(0)
+        Return oStore.Certificates.Find(X509FindType.FindBySubjectName, "Jan Novák", False).Cast(Of X509Certificate2)().First(Function(c) c.HasPrivateKey)
     End Function
 
     Private Shared Function FormFile(p_Vs As String, Optional p_Before As String = "") As String
@@ -69,6 +69,14 @@ Public Class CsszTests
     Public Sub Tray_menu_chooses_and_drops_the_signing_certificate()
         Prepare()
         Main._Certifikat = Nothing
+        ' The user's store holds the user's certificate (and not the portal's, which the portal jobs add).
+        Dim oStore As New X509Store(StoreName.My, StoreLocation.CurrentUser)
+        oStore.Open(OpenFlags.ReadWrite)
+        oStore.RemoveRange(oStore.Certificates.Find(X509FindType.FindBySubjectName, "Portal stand-in", False))
+        ' The program's own list of valid certificates ("Platne") keeps the ones of earlier runs.
+        Dim oValid As New X509Store("Platne")
+        oValid.Open(OpenFlags.ReadWrite)
+        oValid.RemoveRange(New X509Certificate2Collection(oValid.Certificates))
         Using New Dialogs
             Run("itmCertifikát_Click", Nothing, EventArgs.Empty)
         End Using

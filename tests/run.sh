@@ -17,7 +17,15 @@ bash stubs/start.sh --zpmv 12345678:Heslo789c:23457001:12345678 --box vzp01:Vzp1
     --update "download=$PWD/bin/update" || exit 1
 RUNNER=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)
 rm -f tests/bin/results.xml
-MONO_IOMAP=all mono "$RUNNER" tests/bin/Debug/net48/VREP.Tests.dll -noshadow -noappdomain -xml tests/bin/results.xml | tee tests/bin/results.txt
+# Mono may hang or crash after the results are written, finalizing the tray icon: the run ends when
+# the results file is there and the runner has had a moment to end by itself.
+MONO_IOMAP=all mono "$RUNNER" tests/bin/Debug/net48/VREP.Tests.dll -noshadow -noappdomain -xml tests/bin/results.xml > tests/bin/results.txt 2>&1 &
+RUNNER_PID=$!
+tail -f tests/bin/results.txt --pid=$RUNNER_PID &
+until [ -s tests/bin/results.xml ] || ! kill -0 $RUNNER_PID 2>/dev/null; do sleep 1; done
+for i in $(seq 10); do kill -0 $RUNNER_PID 2>/dev/null || break; sleep 1; done
+kill $RUNNER_PID 2>/dev/null
+sleep 1
 pkill -f "Stubs.exe 3129 "
 python3 - <<'PY'
 import os, xml.etree.ElementTree as ET
@@ -28,4 +36,3 @@ a = ET.parse("tests/bin/results.xml").getroot().find("assembly")
 print(f"{int(a.get('passed'))} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed")
 raise SystemExit(int(a.get('total')) == 0 or int(a.get('failed')) + int(a.get('errors', 0)) > 0)
 PY
-# The verdict is the results file's: Mono may still crash after it, finalizing the tray icon.
