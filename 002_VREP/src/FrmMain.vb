@@ -418,7 +418,6 @@ Public Class frmMain
     Private Sub frmMain_FormClosed(ByVal sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         If File.Exists(CESTY.CESTY.AppPath + "\PelvoVexInstall.exe") Then
             If File.Exists(CESTY.CESTY.AppPath + "\Install.XML") Then
-                Dim cProcess As Process = Process.GetCurrentProcess
                 Process.Start(CESTY.CESTY.AppPath + "\PelvoVexInstall.exe", Application.ExecutablePath + ",Install.XML")
             End If
         End If
