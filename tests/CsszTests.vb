@@ -37,9 +37,7 @@ Public Class CsszTests
     End Function
 
     Private Shared Function FormFile(p_Vs As String, Optional p_Before As String = "") As String
-        Dim cDir As String = Path.Combine(Path.GetTempPath(), "vrep-" & Guid.NewGuid().ToString("N"), "VREP")
-        Directory.CreateDirectory(cDir)
-        Dim cFile As String = Path.Combine(cDir, "RELDP.EKO")
+        Dim cFile As String = Path.Combine(Folders.NewFolder("VREP"), "RELDP.EKO")
         File.WriteAllText(cFile, "<?xml version=""1.0"" encoding=""utf-8""?>" & vbCrLf & "<RELDP xmlns=""http://schemas.cssz.cz/RELDP"">" & p_Before & vbCrLf &
                                  "  <eldp09>" & vbCrLf & "    <comp " & p_Vs & " />" & vbCrLf & "  </eldp09>" & vbCrLf & "</RELDP>" & vbCrLf)
         Return cFile

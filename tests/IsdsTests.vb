@@ -15,15 +15,15 @@ Public Class IsdsTests
         Return p_Object.GetType().GetField(p_Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(p_Object)
     End Function
 
-    Private Shared Function NewFolder() As String
-        Dim cDir As String = Path.Combine(Path.GetTempPath(), "vrep-" & Guid.NewGuid().ToString("N"), "VREP")
-        Directory.CreateDirectory(cDir)
+    ''' <summary>A watched folder's VREP subfolder holding an attachment.</summary>
+    Private Shared Function FolderWithAttachment() As String
+        Dim cDir As String = Folders.NewFolder("VREP")
         File.WriteAllText(Path.Combine(cDir, "zprava.pdf"), "%PDF-1.4 test")
         Return cDir
     End Function
 
     Private Shared Function RequestFile(ParamArray p_Lines() As String) As String
-        Dim cFile As String = Path.Combine(NewFolder(), "#zprava.EKO")
+        Dim cFile As String = Path.Combine(FolderWithAttachment(), "#zprava.EKO")
         File.WriteAllLines(cFile, p_Lines)
         Return cFile
     End Function
@@ -79,7 +79,7 @@ Public Class IsdsTests
 
     <Fact>
     Public Sub Wrong_password_and_unknown_box_are_refused()
-        Dim cFile As String = Path.Combine(NewFolder(), "zprava.pdf")
+        Dim cFile As String = Path.Combine(FolderWithAttachment(), "zprava.pdf")
         Dim cId As String = Nothing
         Dim oDialogs As New Dialogs
         Using oDialogs
@@ -92,7 +92,7 @@ Public Class IsdsTests
 
     ''' <summary>Sends a form to the CSSZ test box and records it, as frmSend.SEND_CSSZ does.</summary>
     Private Shared Function SendToCssz(p_Main As VREP.frmMain, p_Form As String) As String
-        Dim cFile As String = Path.Combine(NewFolder(), "RELDP.EKO")
+        Dim cFile As String = Path.Combine(FolderWithAttachment(), "RELDP.EKO")
         File.WriteAllText(cFile, p_Form)
         Dim cId As String = Nothing
         Assert.Equal("0000", New ISDS.ISDS(SENDER, SENDER_PWD, True).ISDS_Send_Message("9tsaf6s", "Podani RELDP", cFile, "Podani-RELDP.xml", cId))
@@ -134,7 +134,7 @@ Public Class IsdsTests
     <Fact>
     Public Sub Library_reads_the_CSSZ_answer_and_signed_messages()
         Dim oISDS As New ISDS.ISDS(SENDER, SENDER_PWD, True)
-        Dim cFile As String = Path.Combine(NewFolder(), "zprava.pdf")
+        Dim cFile As String = Path.Combine(FolderWithAttachment(), "zprava.pdf")
         Dim cId As String = Nothing
         Assert.Equal("0000", oISDS.ISDS_Send_Message("f2rm5cd", "Pro Evu", cFile, "application/pdf", "zprava.pdf", cId))
         Assert.Null(oISDS.ISDS_Get_CSSZ_Result(cId))

@@ -16,8 +16,7 @@ Public Class PortalTests
 
     ''' <summary>A request file and its batch; gives the request file, the batch in p_Batch.</summary>
     Private Shared Function Request(p_Kind As String, p_Lines() As String, ByRef p_Batch As String, ParamArray p_Batch_Lines() As String) As String
-        Dim cDir As String = Path.Combine(Path.GetTempPath(), "vrep-" & Guid.NewGuid().ToString("N"), "VREP")
-        Directory.CreateDirectory(cDir)
+        Dim cDir As String = Folders.NewFolder("VREP")
         p_Batch = Path.Combine(cDir, p_Lines(1))
         File.WriteAllLines(p_Batch, p_Batch_Lines)
         Dim cRequest As String = Path.Combine(cDir, p_Kind & "1.EKO")

@@ -9,12 +9,6 @@ Imports System.Reflection
 Public Class UpdateTests
     Private Shared ReadOnly g_Bin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(UpdateTests).Assembly.Location), "../../../../bin"))
 
-    Private Shared Function NewFolder() As String
-        Dim cDir As String = Path.Combine(Path.GetTempPath(), "vrep-update-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(cDir)
-        Return cDir
-    End Function
-
     Private Shared Function Start(p_Exe As String, Optional p_Args As String = "") As Process
         ' Its output goes nowhere, so that no program it starts holds the test run's output open.
         Return Process.Start(New ProcessStartInfo("sh", "-c 'exec mono """ & p_Exe & """ " & p_Args & " >/dev/null 2>&1'") With {.UseShellExecute = False})
@@ -38,7 +32,7 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub Newer_version_is_installed_and_the_program_starts_again()
-        Dim cDir As String = NewFolder()
+        Dim cDir As String = Folders.NewFolder()
         For Each cFile In Directory.GetFiles(g_Bin)
             File.Copy(cFile, Path.Combine(cDir, Path.GetFileName(cFile)))
         Next
@@ -62,7 +56,7 @@ Public Class UpdateTests
     <InlineData("Copy", False, False)>
     <InlineData("Deleted", False, True)>
     Public Sub Updater_resumes_after_the_phases_already_done(p_Status As String, p_Archived As Boolean, p_Kept As Boolean)
-        Dim cDir As String = NewFolder()
+        Dim cDir As String = Folders.NewFolder()
         Directory.CreateDirectory(Path.Combine(cDir, "install"))
         ' A small program stands for the old and the new Vrep.exe, which the updater starts again.
         File.Copy(Path.Combine(g_Bin, "example", "IsdsExample.exe"), Path.Combine(cDir, "Vrep.exe"))
