@@ -18,7 +18,7 @@ if [ -n "${UPDATE_VERSION:-}" ]; then
 fi
 bash stubs/start.sh "${UPDATE[@]}" || exit 1
 export DISPLAY=${DISPLAY:-:5} MONO_IOMAP=all http_proxy=http://127.0.0.1:${STUB_PORT:-3128} https_proxy=http://127.0.0.1:${STUB_PORT:-3128}
-if [ ! -e "/tmp/.X11-unix/X${DISPLAY#:}" ]; then
+if ! kill -0 "$(cat "/tmp/.X${DISPLAY#:}-lock" 2>/dev/null)" 2>/dev/null; then
     Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 &
     sleep 1
     trayer --edge bottom --align right --widthtype pixel --width 100 --height 24 >/dev/null 2>&1 &

@@ -8,9 +8,13 @@ for P in 002_VREP/src/VREP.vbproj 002_VREP/PelvoVexInstall/PelvoVexInstall.vbpro
     dotnet build $P -nologo -v q -p:Version=1.0.0.1 -p:OutputPath="$PWD/bin/update/" >/dev/null || exit 1
 done
 # The forms need a display; the data-box and other jobs need the stand-ins, with logins of their own.
-if [ -z "${DISPLAY:-}" ]; then
-    export DISPLAY=:98
-    [ -e /tmp/.X11-unix/X98 ] || { Xvfb :98 -screen 0 1024x768x24 >/dev/null 2>&1 & sleep 1; }
+# A display counts as running while the process in its lock file lives; else Xvfb takes a free one.
+if ! kill -0 "$(cat "/tmp/.X${DISPLAY#:}-lock" 2>/dev/null)" 2>/dev/null; then
+    rm -f tests/bin/display
+    Xvfb -displayfd 3 -screen 0 1024x768x24 3>tests/bin/display 2>/dev/null &
+    XVFB_PID=$!
+    until [ -s tests/bin/display ]; do sleep 0.2; done
+    export DISPLAY=:$(cat tests/bin/display)
 fi
 export STUB_PORT=3129 http_proxy=http://127.0.0.1:3129 https_proxy=http://127.0.0.1:3129 no_proxy=127.0.0.1
 bash stubs/start.sh --zpmv 12345678:Heslo789c:23457001:12345678 --box vzp01:Vzp12345:i48ae3q:"Všeobecná zdravotní pojišťovna" --box cssz01:Cssz1234:9tsaf6s:"Česká správa sociálního zabezpečení" \
@@ -27,6 +31,7 @@ for i in $(seq 10); do kill -0 $RUNNER_PID 2>/dev/null || break; sleep 1; done
 kill $RUNNER_PID 2>/dev/null
 sleep 1
 pkill -f "Stubs.exe 3129 "
+[ -n "${XVFB_PID:-}" ] && kill $XVFB_PID
 python3 - <<'PY'
 import os, xml.etree.ElementTree as ET
 if not os.path.exists("tests/bin/results.xml"):
