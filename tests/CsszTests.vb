@@ -94,7 +94,7 @@ Public Class CsszTests
         Prepare()
         Dim cId As String = SendUnattended(FormFile("vs=""" & TEST_ICO & """"))
         Assert.Equal(32, cId.Length)
-        For Each cFile In {"Data.Xml", "Send.Xml", "Send_Response.Xml"}
+        For Each cFile In {"Data.xml", "Send.Xml", "Send_Response.xml"}
             Assert.True(File.Exists(Folder(cId) & cFile), cFile)
         Next
 

@@ -123,7 +123,7 @@ Public Class IsdsTests
         End Using
         oMain.Timer.Enabled = False
 
-        Assert.True(File.Exists(VREP.CESTY.CommonData & "CSSZ_RELDP/ISDS-" & cOk & "/OK.xml"))
+        Assert.True(File.Exists(VREP.CESTY.CommonData & "CSSZ_RELDP/ISDS-" & cOk & "/Ok.xml"))
         Assert.True(File.Exists(VREP.CESTY.CommonData & "CSSZ_RELDP/ISDS-" & cError & "/Error.xml"))
         Assert.Contains("3001", oDialogs.All)
         Assert.Null(Entry(oMain, cOk))

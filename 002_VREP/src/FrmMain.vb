@@ -56,13 +56,15 @@ Public Class frmMain
     Private Sub GetSubMoonDirs(ByVal p_SubDir As System.IO.DirectoryInfo)
         Dim aFiles() As System.IO.FileInfo = Nothing
         SetTips(My.Resources.ToolSearch + " - " + p_SubDir.FullName)
-        If p_SubDir.Name.Substring(0, 1) = "$" Then
+        ' A symbolic link is not followed, nor searched through by GetFiles: links such as Linux's
+        ' /proc/<pid>/root lead back into the searched tree without end.
+        If p_SubDir.Name.Substring(0, 1) = "$" OrElse (p_SubDir.Attributes And FileAttributes.ReparsePoint) <> 0 Then
             Exit Sub
         End If
 
         Try
             If p_SubDir.Attributes <> 0 Then
-                aFiles = p_SubDir.GetFiles("MZDYMAIN.EXE", System.IO.SearchOption.AllDirectories)
+                aFiles = p_SubDir.GetFiles("MZDYMAIN.EXE", System.IO.SearchOption.TopDirectoryOnly)
             End If
 
 
@@ -70,15 +72,14 @@ Public Class frmMain
                 SetMoonDirs(oFILE)
             Next
         Catch ex As Exception
-            Try
-                For Each oDIR As System.IO.DirectoryInfo In p_SubDir.GetDirectories
-                    If oDIR.Attributes <> 0 Then
-                        GetSubMoonDirs(oDIR)
-                    End If
-                Next
-            Catch ex2 As Exception
-
-            End Try
+        End Try
+        Try
+            For Each oDIR As System.IO.DirectoryInfo In p_SubDir.GetDirectories
+                If oDIR.Attributes <> 0 Then
+                    GetSubMoonDirs(oDIR)
+                End If
+            Next
+        Catch ex2 As Exception
 
         End Try
 
@@ -416,6 +417,8 @@ Public Class frmMain
     End Function
 
     Private Sub frmMain_FormClosed(ByVal sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        ' The tray icon goes with the form: left to End's finalizers, Mono's hangs or fails on the closed display.
+        NotifyIcon.Dispose()
         If File.Exists(CESTY.CESTY.AppPath + "\PelvoVexInstall.exe") Then
             If File.Exists(CESTY.CESTY.AppPath + "\Install.XML") Then
                 Process.Start(CESTY.CESTY.AppPath + "\PelvoVexInstall.exe", Application.ExecutablePath + ",Install.XML")

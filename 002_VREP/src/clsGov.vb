@@ -23,10 +23,10 @@ Public Class clsGov
         ' Doplneno 20140106
         ' Kontrola zda neprisla chyba pri komunikaci s aplikaci (napr. ve spisce)
         g_ResultNameSpace.AddNamespace("gov", _XMLResult.DocumentElement.Attributes("xmlns").Value)
-        ' An error number in the answer decides between Error.xml and OK.xml in the ISDS-<Id>
+        ' An error number in the answer decides between Error.xml and Ok.xml in the ISDS-<Id>
         ' folder.
         If IsNothing(Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Number")) Then
-            _XMLResult.Save(CESTY.CESTY.CommonData & VREP.frmMain._XMLApp.GetAttribut("Class") & "\ISDS-" & VREP.frmMain._XMLApp.GetAttribut("Id") & "\OK.xml")
+            _XMLResult.Save(CESTY.CESTY.CommonData & VREP.frmMain._XMLApp.GetAttribut("Class") & "\ISDS-" & VREP.frmMain._XMLApp.GetAttribut("Id") & "\Ok.xml")
         Else
             _XMLResult.Save(CESTY.CESTY.CommonData & VREP.frmMain._XMLApp.GetAttribut("Class") & "\ISDS-" & VREP.frmMain._XMLApp.GetAttribut("Id") & "\Error.xml")
             If MessageBox.Show(String.Format(My.Resources.Resources.PodaniErr, Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Number"), Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Text")), My.Resources.Resources.Hlavicka, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes Then

@@ -101,7 +101,7 @@ Public Class frmISDS
                 IO.Directory.CreateDirectory(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_Error)
             End If
             Dim návrat_S As ISDS.ISDS_Service.tSignedMessDownOutput = p_ISDS.ISDS_Get_SentMessage(lc_Error)
-            IO.File.WriteAllBytes(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_Error & "\" & "OK.zfo", návrat_S.dmSignature)
+            IO.File.WriteAllBytes(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_Error & "\" & "Ok.zfo", návrat_S.dmSignature)
             StatusLabel.Text = My.Resources.StatusProslo
             MessageBox.Show(My.Resources.PodaniOK, My.Resources.HlavickaISDS, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()

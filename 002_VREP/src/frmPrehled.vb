@@ -159,7 +159,7 @@ Public Class frmPrehled
             v_Dir = CESTY.CommonData + grdData.Rows(e.RowIndex).Cells("DRUH").Value + "\" + grdData.Rows(e.RowIndex).Cells("ID").Value
             ' A row with Ok.zfo is a data box message, and its protocol comes from GenerateISDS.
             ' Other rows use the form header found through resources.
-            If System.IO.File.Exists(v_Dir & "\Ok.Zfo") Then
+            If System.IO.File.Exists(v_Dir & "\Ok.zfo") Then
                 ' An existing Protokol.HTM is reused and not rebuilt.
                 If Not System.IO.File.Exists(v_Dir & "\Protokol.HTM") Then
                     frmResult.GenerateISDS(v_Dir, CStr(grdData.Rows(e.RowIndex).Cells("DRUH").Value))

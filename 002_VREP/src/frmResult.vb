@@ -14,7 +14,7 @@ Public Class frmResult
         Dim l_html As String = "<HTML><BODY><TABLE width='100%'><TR><TD align='CENTER'>" & p_Hlavicka & "</TD></TR></TABLE><TABLE>"
 
         Dim l_signedCms As New System.Security.Cryptography.Pkcs.SignedCms
-        l_signedCms.Decode(System.IO.File.ReadAllBytes(p_SubDir & "\Ok.Zfo"))
+        l_signedCms.Decode(System.IO.File.ReadAllBytes(p_SubDir & "\Ok.zfo"))
         Dim xmlDoc As New System.Xml.XmlDocument
         ' With no resolver, external DTDs and entities in the message are not fetched.
         xmlDoc.XmlResolver = Nothing
@@ -24,6 +24,26 @@ Public Class frmResult
         ' that declaration throws here.
         xmlNamespaceManager.AddNamespace("q", xmlDoc.DocumentElement.Attributes("xmlns:q").Value)
 
+        Dim l_Zprava As System.Xml.XmlNode = xmlDoc.DocumentElement.SelectSingleNode("q:dmReturnedMessage", xmlNamespaceManager)
+        l_html += "<TR><TD width=400 valign='TOP'>Datum&nbsp;odeslání</TD><TD>" & System.IO.Directory.GetCreationTime(p_SubDir).ToString & "</TD></TR>"
+        l_html += "<TR><TD width=400 >Id podání</TD><TD>" & System.Net.WebUtility.HtmlEncode(l_Zprava.SelectSingleNode("q:dmDm/q:dmID", xmlNamespaceManager).InnerText) & "</TD></TR>"
+        If IsNothing(l_Zprava.SelectSingleNode("q:dmDeliveryTime", xmlNamespaceManager)) Then
+            l_html += "<TR><TD width=400 >Datum přijetí</TD><TD>Není známo</TD></TR>"
+        Else
+            l_html += "<TR><TD width=400 >Datum přijetí</TD><TD>" & System.Net.WebUtility.HtmlEncode(l_Zprava.SelectSingleNode("q:dmDeliveryTime", xmlNamespaceManager).InnerText) & "</TD></TR>"
+        End If
+
+        ' The annotation, then each file by its description; an XML file line by line as Data.xml is.
+        l_html += "<TR><TD  width=400 valign='TOP'>Obsah podání</TD><TD><SAMP><NOBR><B>"
+        l_html += System.Net.WebUtility.HtmlEncode(l_Zprava.SelectSingleNode("q:dmDm/q:dmAnnotation", xmlNamespaceManager).InnerText) & "<BR>"
+        For Each xFile As Xml.XmlElement In l_Zprava.SelectNodes("q:dmDm/q:dmFiles/q:dmFile", xmlNamespaceManager)
+            l_html += System.Net.WebUtility.HtmlEncode(xFile.GetAttribute("dmFileDescr")) & "<BR>"
+            If xFile.GetAttribute("dmMimeType") = "application/xml" Then
+                For Each Radek In System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(xFile.SelectSingleNode("q:dmEncodedContent", xmlNamespaceManager).InnerText)).Replace(vbCr, "").Split(vbLf)
+                    l_html += Radek.Replace("<", "&lt;").Replace(">", "&gt;").Replace(" ", "&nbsp;") & "<BR>"
+                Next
+            End If
+        Next
         l_html += "</B></NOBR></SAMP></TD></TR></TABLE></BODY></HTML>"
         System.IO.File.WriteAllText(p_SubDir & "\Protokol.HTM", l_html)
     End Sub

@@ -397,7 +397,7 @@ Public Class frmSend
                 If Not Directory.Exists(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\ISDS-" + g_ISDS_ID) Then
                     Directory.CreateDirectory(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\ISDS-" + g_ISDS_ID)
                 End If
-                File.WriteAllText(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\ISDS-" + g_ISDS_ID + "\Data.Xml", oCSSZ._InData)
+                File.WriteAllText(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\ISDS-" + g_ISDS_ID + "\Data.xml", oCSSZ._InData)
                 ' The box ID and password are stored encrypted together so the answer can be
                 ' fetched with the same login.
                 Dim cPWD As String = frmMain._Crypt.Encrypt(cmbISDS.Text & "|" & txtPasword.Text)
@@ -468,14 +468,14 @@ Public Class frmSend
                 Exit Sub
             End If
             g_Id = oGOV._CorrelationId
-            ' One directory per correlation ID holds Data.Xml, Send.Xml and Send_Response.Xml.
+            ' One directory per correlation ID holds Data.xml, Send.Xml and Send_Response.xml.
             If Not Directory.Exists(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\" + g_Id) Then       'Prvních 5 min
                 Directory.CreateDirectory(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\" + g_Id)
             End If
             'Uložení dat odeslaného XML  a odpověď
-            File.WriteAllText(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\" + g_Id + "\Data.Xml", oCSSZ._InData)
+            File.WriteAllText(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\" + g_Id + "\Data.xml", oCSSZ._InData)
             oGOV.SaveRequest(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\" + g_Id + "\Send.Xml")
-            oGOV._XMLResult.Save(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\" + g_Id + "\Send_Response.Xml")
+            oGOV._XMLResult.Save(CESTY.CESTY.CommonData + g_Resource.GetObject("GovTalk_Class") + "\" + g_Id + "\Send_Response.xml")
             'Uložit status a přidat novou položku s correlationId
             frmMain._XMLApp.AddAttributes("App/Portal", "CorrelationId", {
                                    {"Id", g_Id},
