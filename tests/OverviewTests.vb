@@ -24,7 +24,6 @@ Public Class OverviewTests
         For Each cFile In p_Files
             File.WriteAllText(cDir & cFile, "<RELDP xmlns=""http://schemas.cssz.cz/RELDP"">" & vbCrLf & "  <eldp09 />" & vbCrLf & "</RELDP>")
         Next
-        Thread.Sleep(1100)
         Return cDir
     End Function
 
@@ -38,9 +37,13 @@ Public Class OverviewTests
                 End Using
                 Assert.Equal({"Nebylo nalezeno žádné podání."}, oDialogs.Texts)
 
+                ' The folders' times order the rows: each comes a second after the one before.
                 Submission("CSSZ_RELDP", "A", "Data.xml", "Ok.xml")
+                Thread.Sleep(1100)
                 Submission("CSSZ_ONZ", "B", "Data.xml", "Error.xml", "Ok.xml")
+                Thread.Sleep(1100)
                 Submission("CSSZ_HPN", "C")
+                Thread.Sleep(1100)
                 ' A message sent to a data box, with its signed copy from the stand-in, as frmISDS keeps it.
                 Dim oISDS As New ISDS.ISDS("firma01", "Heslo123a", False)
                 Dim cXml As String = Path.Combine(Folders.NewFolder(), "podani.xml")

@@ -417,7 +417,8 @@ Public Class frmMain
     End Function
 
     Private Sub frmMain_FormClosed(ByVal sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
-        ' The tray icon goes with the form: left to End's finalizers, Mono's hangs or fails on the closed display.
+        ' The tray icon goes with the form: left to End's finalizers, Mono's hangs or fails on the
+        ' closed display.
         NotifyIcon.Dispose()
         If File.Exists(CESTY.CESTY.AppPath + "\PelvoVexInstall.exe") Then
             If File.Exists(CESTY.CESTY.AppPath + "\Install.XML") Then

@@ -27,11 +27,8 @@ Public Class frmResult
         Dim l_Zprava As System.Xml.XmlNode = xmlDoc.DocumentElement.SelectSingleNode("q:dmReturnedMessage", xmlNamespaceManager)
         l_html += "<TR><TD width=400 valign='TOP'>Datum&nbsp;odeslání</TD><TD>" & System.IO.Directory.GetCreationTime(p_SubDir).ToString & "</TD></TR>"
         l_html += "<TR><TD width=400 >Id podání</TD><TD>" & System.Net.WebUtility.HtmlEncode(l_Zprava.SelectSingleNode("q:dmDm/q:dmID", xmlNamespaceManager).InnerText) & "</TD></TR>"
-        If IsNothing(l_Zprava.SelectSingleNode("q:dmDeliveryTime", xmlNamespaceManager)) Then
-            l_html += "<TR><TD width=400 >Datum přijetí</TD><TD>Není známo</TD></TR>"
-        Else
-            l_html += "<TR><TD width=400 >Datum přijetí</TD><TD>" & System.Net.WebUtility.HtmlEncode(l_Zprava.SelectSingleNode("q:dmDeliveryTime", xmlNamespaceManager).InnerText) & "</TD></TR>"
-        End If
+        Dim l_Doruceno As System.Xml.XmlNode = l_Zprava.SelectSingleNode("q:dmDeliveryTime", xmlNamespaceManager)
+        l_html += "<TR><TD width=400 >Datum přijetí</TD><TD>" & If(l_Doruceno Is Nothing, "Není známo", System.Net.WebUtility.HtmlEncode(l_Doruceno.InnerText)) & "</TD></TR>"
 
         ' The annotation, then each file by its description; an XML file line by line as Data.xml is.
         l_html += "<TR><TD  width=400 valign='TOP'>Obsah podání</TD><TD><SAMP><NOBR><B>"
