@@ -2,7 +2,8 @@
 # Starts the stand-in servers (bin/stubs/Stubs.exe) in the background on 127.0.0.1:${STUB_PORT:-3128}
 # after making their certificates once (in one folder of the user's, so that every checkout
 # agrees with the user's certificate store) and giving the TLS one to Mono's trust store.
-# The callers then export http_proxy and https_proxy=http://127.0.0.1:$STUB_PORT.
+# The callers then export http_proxy and https_proxy=http://127.0.0.1:$STUB_PORT. The process id is
+# kept beside the log (stubs-$PORT.pid): the next start on the port ends that process alone.
 # Box logins: login:password:box id:user name, the first the default one of the README. The update
 # offered is the program's own build (bin/) unless the caller gives --update download=<folder>.
 cd "$(dirname "$0")"
@@ -37,8 +38,9 @@ if [ ! -f $DIR/user.pfx ]; then
     (cd "$DIR" && certmgr -add -c My user.cer >/dev/null && certmgr -importKey -c -p stub My user.pfx >/dev/null)
 fi
 cert-sync --quiet --user $DIR/proxy.pem >/dev/null
-pkill -f "Stubs.exe $PORT " 2>/dev/null
+pkill -F $DIR/stubs-$PORT.pid -f Stubs.exe 2>/dev/null
 mono ../bin/stubs/Stubs.exe $PORT "$DIR" --box firma01:Heslo123a:f1rm4ab:"Jan Novák" --box firma02:Heslo456b:f2rm5cd:"Eva Malá" \
     --zpmv 12345678:Heslo789c:23457001:12345678 --update download="$(cd .. && pwd)/bin" "$@" > $DIR/stubs-$PORT.log 2>&1 &
+echo $! > $DIR/stubs-$PORT.pid
 for i in $(seq 50); do grep -q listening $DIR/stubs-$PORT.log 2>/dev/null && exit 0; sleep 0.2; done
 cat $DIR/stubs-$PORT.log; exit 1

@@ -51,6 +51,12 @@ Public Class UpdateTests
         Assert.Equal("1.0.0.1", AssemblyName.GetAssemblyName(Path.Combine(cDir, "ISDS.dll")).Version.ToString())
     End Sub
 
+    <Fact>
+    Public Sub Common_data_is_one_folder_for_every_version()
+        ' A newer version polls and lists what an earlier one sent: the version folder is left out.
+        Assert.Equal(Path.GetDirectoryName(Windows.Forms.Application.CommonAppDataPath) & "\", VREP.CESTY.CommonData)
+    End Sub
+
     <Theory>
     <InlineData("None", True, False)>
     <InlineData("Copy", False, False)>

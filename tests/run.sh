@@ -2,11 +2,23 @@
 # Builds the program, its updater and the tests, then runs the tests under Mono.
 set -o pipefail
 cd "$(dirname "$0")/.."
+# The run's temporary folder, later also the tests' home, is removed at its end; of the test runner's
+# common application data folder under Mono (CESTY.CommonData of the tests), what the run added.
+DATA="/usr/share/.NET Foundation"
+DATA_BEFORE=$(find "$DATA" 2>/dev/null | sort)
+RUN_HOME=$(mktemp -d)
+clean() { comm -13 <(echo "$DATA_BEFORE") <(find "$DATA" 2>/dev/null | sort) | xargs -r -d '\n' rm -rf; rm -rf "$RUN_HOME"; }
+trap clean EXIT
+export TMPDIR=$RUN_HOME
 dotnet build VREP.slnx -nologo -v q || exit 1
 # The update that the vendor's stand-in offers: the same program built as a newer version.
 for P in 002_VREP/src/VREP.vbproj 002_VREP/PelvoVexInstall/PelvoVexInstall.vbproj; do
     dotnet build $P -nologo -v q -p:Version=1.0.0.1 -p:OutputPath="$PWD/bin/update/" >/dev/null || exit 1
 done
+RUNNER=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)
+# The tests have a home of their own (certificate stores, settings, stand-ins' files).
+export HOME=$RUN_HOME
+unset XDG_DATA_HOME XDG_CONFIG_HOME
 # The forms need a display; the data-box and other jobs need the stand-ins, with logins of their own.
 # A display counts as running while the process in its lock file lives; else Xvfb takes a free one.
 if ! kill -0 "$(cat "/tmp/.X${DISPLAY#:}-lock" 2>/dev/null)" 2>/dev/null; then
@@ -19,7 +31,6 @@ fi
 export STUB_PORT=3129 http_proxy=http://127.0.0.1:3129 https_proxy=http://127.0.0.1:3129 no_proxy=127.0.0.1
 bash stubs/start.sh --zpmv 12345678:Heslo789c:23457001:12345678 --box vzp01:Vzp12345:i48ae3q:"Všeobecná zdravotní pojišťovna" --box cssz01:Cssz1234:9tsaf6s:"Česká správa sociálního zabezpečení" \
     --update "download=$PWD/bin/update" || exit 1
-RUNNER=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)
 rm -f tests/bin/results.xml
 # Mono may hang or crash after the results are written, finalizing the tray icon: the run ends when
 # the results file is there and the runner has had a moment to end by itself.
@@ -30,7 +41,7 @@ until [ -s tests/bin/results.xml ] || ! kill -0 $RUNNER_PID 2>/dev/null; do slee
 for i in $(seq 10); do kill -0 $RUNNER_PID 2>/dev/null || break; sleep 1; done
 kill $RUNNER_PID 2>/dev/null
 sleep 1
-pkill -f "Stubs.exe 3129 "
+pkill -F "$HOME/.local/share/vrep-stubs/stubs-3129.pid" -f Stubs.exe
 [ -n "${XVFB_PID:-}" ] && kill $XVFB_PID
 python3 - <<'PY'
 import os, xml.etree.ElementTree as ET

@@ -33,7 +33,7 @@ Module CESTY
 		Get
 			' CommonAppDataPath ends in a folder named after the version, so removing it keeps the
 			' data shared by all versions; ExtraPath adds a subfolder when set.
-			Return lsAddBs(lsCheckPath(Application.CommonAppDataPath.Replace("\" & Application.ProductVersion, "") + _
+			Return lsAddBs(lsCheckPath(Application.CommonAppDataPath.Replace(IO.Path.DirectorySeparatorChar & Application.ProductVersion, "") + _
 																	IIf(lcExtraPath = "", "", "\" & lcExtraPath)))
 		End Get
 	End Property
