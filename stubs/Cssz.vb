@@ -3,7 +3,8 @@
 ' stand-in serves, unpacked and its signature checked; it is acknowledged with a new CorrelationID, a
 ' ResponseEndPoint and a PollInterval. A poll answers with the processing result made from the
 ' submitted form (an error answer when the form fails the check), a delete answers and forgets the
-' submission, and an unknown CorrelationID gets an error answer.
+' submission, and an unknown CorrelationID gets an error answer. The submissions are kept as files in
+' the stand-ins' folder, so that the stand-in started again (./start.sh with an update) knows them.
 Imports System.IO.Compression
 Imports System.Security.Cryptography.Pkcs
 
@@ -15,7 +16,12 @@ Public Module Cssz
         Public [Class], Key, Errors As String
     End Class
 
-    Private ReadOnly g_Submissions As New Dictionary(Of String, Submission)
+    Private ReadOnly g_Submissions As New Object
+
+    ''' <summary>The file of a submission: its class, key and errors, a line each.</summary>
+    Private Function Stored(p_Id As String) As String
+        Return Path.Combine(Directory.CreateDirectory(Path.Combine(CertDir, "cssz")).FullName, p_Id & ".txt")
+    End Function
     ' Root element of each CSSZ form (in the namespace http://schemas.cssz.cz/<root>) and its GovTalk class.
     Private ReadOnly g_Forms As New Dictionary(Of String, String) From {
         {"RELDP", "CSSZ_RELDP"}, {"NEMPRI", "CSSZ_NEM_PRI"}, {"ONZ", "CSSZ_ONZ"}, {"pvpoj", "CSSZ_PVPOJ"}, {"PodaniHPN", "CSSZ_HPN"}}
@@ -40,16 +46,17 @@ Public Module Cssz
                     Return Answer("error", cClass, "", cKey, cEndPoint, "", Fault("2010", "Podání nelze rozšifrovat nebo ověřit jeho podpis: " & ex.Message))
                 End Try
                 cId = Guid.NewGuid().ToString("N").ToUpperInvariant()
-                g_Submissions(cId) = oSub
+                File.WriteAllLines(Stored(cId), {oSub.Class, oSub.Key, oSub.Errors})
                 Console.WriteLine("  CSSZ submission " & cId & " " & cClass & If(oSub.Errors = "", " ok", " with errors: " & oSub.Errors))
                 Return Answer("acknowledgement", cClass, cId, cKey, cEndPoint, "", "")
             End If
-            If Not g_Submissions.ContainsKey(cId) Then
+            If cId = "" OrElse Not File.Exists(Stored(cId)) Then
                 Return Answer("error", cClass, cId, cKey, cEndPoint, "", Fault("2020", "CorrelationID " & cId & " není známo."))
             End If
-            Dim oKnown As Submission = g_Submissions(cId)
+            Dim aKnown() As String = File.ReadAllLines(Stored(cId))
+            Dim oKnown As New Submission With {.Class = aKnown(0), .Key = aKnown(1), .Errors = aKnown(2)}
             If cFunction = "delete" Then
-                g_Submissions.Remove(cId)
+                File.Delete(Stored(cId))
                 Return Answer("response", cClass, cId, cKey, cEndPoint, "", "")
             End If
             If oKnown.Errors <> "" Then
