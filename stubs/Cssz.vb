@@ -50,13 +50,14 @@ Public Module Cssz
                 Console.WriteLine("  CSSZ submission " & cId & " " & cClass & If(oSub.Errors = "", " ok", " with errors: " & oSub.Errors))
                 Return Answer("acknowledgement", cClass, cId, cKey, cEndPoint, "", "")
             End If
-            If cId = "" OrElse Not File.Exists(Stored(cId)) Then
+            Dim cStored As String = Stored(cId)
+            If Not File.Exists(cStored) Then
                 Return Answer("error", cClass, cId, cKey, cEndPoint, "", Fault("2020", "CorrelationID " & cId & " není známo."))
             End If
-            Dim aKnown() As String = File.ReadAllLines(Stored(cId))
+            Dim aKnown() As String = File.ReadAllLines(cStored)
             Dim oKnown As New Submission With {.Class = aKnown(0), .Key = aKnown(1), .Errors = aKnown(2)}
             If cFunction = "delete" Then
-                File.Delete(Stored(cId))
+                File.Delete(cStored)
                 Return Answer("response", cClass, cId, cKey, cEndPoint, "", "")
             End If
             If oKnown.Errors <> "" Then
