@@ -18,6 +18,8 @@ Imports System.Threading
 
 Public Class Request
     Public Method As String
+    ''' <summary>http, or https inside a CONNECT tunnel.</summary>
+    Public Scheme As String
     Public Host As String
     Public Path As String
     Public Query As String = ""
@@ -104,7 +106,7 @@ Public Module Server
     End Sub
 
     Private Function Dispatch(p_Req As Request) As Response
-        Console.WriteLine(p_Req.Method & " " & p_Req.Host & p_Req.Path & p_Req.Query)
+        Console.WriteLine(p_Req.Method & " " & p_Req.Scheme & "://" & p_Req.Host & p_Req.Path & p_Req.Query)
         Try
             Select Case p_Req.Host.ToLowerInvariant()
                 Case "www.vendor.example"
@@ -142,7 +144,7 @@ Public Module Server
         Dim cLine As String = ReadLine(p_Stream)
         If String.IsNullOrEmpty(cLine) Then Return Nothing
         Dim aParts() As String = cLine.Split(" "c)
-        Dim oReq As New Request With {.Method = aParts(0), .Host = p_Host}
+        Dim oReq As New Request With {.Method = aParts(0), .Host = p_Host, .Scheme = If(p_Host Is Nothing, "http", "https")}
         Dim cTarget As String = aParts(1)
         Do
             cLine = ReadLine(p_Stream)

@@ -138,6 +138,14 @@ Public Class IsdsTests
         Dim cId As String = Nothing
         Assert.Equal("0000", oISDS.ISDS_Send_Message("f2rm5cd", "Pro Evu", cFile, "application/pdf", "zprava.pdf", cId))
         Assert.Null(oISDS.ISDS_Get_CSSZ_Result(cId))
+        ' No answer at all, here from a proxy that is not there, is no answer yet either.
+        Dim oProxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:1")
+        Try
+            Assert.Null(oISDS.ISDS_Get_CSSZ_Result(cId))
+        Finally
+            Net.WebRequest.DefaultWebProxy = oProxy
+        End Try
 
         Dim oNames As XmlNamespaceManager = Nothing
         Dim oReceived As XmlDocument = SignedContent(New ISDS.ISDS("firma02", "Heslo456b", True).ISDS_Get_SignedMessage(cId).dmSignature, oNames)

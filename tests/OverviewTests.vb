@@ -93,6 +93,11 @@ Public Class OverviewTests
                 Assert.DoesNotContain("dobre", cItems)
                 Assert.Contains("&nbsp;&nbsp;&lt;eldp09&nbsp;/&gt;<BR>", cItems)
 
+                Dim cOne As String = ErrorProtocol("<Keys><Key>1</Key></Keys>",
+                    "<Message xmlns=""http://www.cssz.cz/XMLSchema/envelope""><Body><ProcessingResult><Details>" &
+                    "<Item result=""ERROR"" errMsg=""E3"" name=""jedina"" /></Details></ProcessingResult></Body></Message>")
+                Assert.Contains("<SAMP style=""color:#800000"">E3</SAMP>", cOne)
+
                 Dim cSingle As String = ErrorProtocol("<Keys><Key>1</Key></Keys>",
                     "<Message xmlns=""http://www.cssz.cz/XMLSchema/envelope""><Body><ProcessingResult><Error><Text>Chybny &lt;podpis&gt;</Text></Error></ProcessingResult></Body></Message>")
                 Assert.Contains("<B><TABLE>Chybny &lt;podpis&gt;</TABLE>", cSingle)
@@ -145,6 +150,7 @@ Public Class OverviewTests
         Using New Dialogs
             oDirs.btnAdd.PerformClick()
         End Using
+        Assert.True(oDirs.btnDelete.Visible)
         oDirs.Close()
 
         Assert.Equal({cNew}, MoonDirs())

@@ -113,6 +113,11 @@ Public Class RulesTests
         Assert.Contains("^", oBAD._Errors)
         Assert.Contains("Chyba : ", oBAD._Errors)
         Assert.Contains("vs", oBAD._ErrorsHTML)
+
+        ' A value that a message quotes is text in the page, not markup: here a number that is none.
+        Dim oMARKUP As New VREP.XMLPelvoVex(ReldpFile("<comp vs=""&lt;b&gt;1"" />"), cXSD.Replace("xs:string", "xs:int"), Nothing)
+        Assert.False(oMARKUP._ResultOk)
+        Assert.DoesNotContain("<b>", oMARKUP._ErrorsHTML)
     End Sub
 
     <Fact>

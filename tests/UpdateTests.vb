@@ -49,6 +49,13 @@ Public Class UpdateTests
         Assert.Equal("1.0.0.1", AssemblyName.GetAssemblyName(cExe).Version.ToString())
         Assert.Equal("1.0.0.0", AssemblyName.GetAssemblyName(Path.Combine(cDir, "previous", "1.0.0.0", "Vrep.exe")).Version.ToString())
         Assert.Equal("1.0.0.1", AssemblyName.GetAssemblyName(Path.Combine(cDir, "ISDS.dll")).Version.ToString())
+        ' The update was fetched through TLS only, as the stand-ins' log shows.
+        Dim cLog As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".local/share/vrep-stubs/stubs-" & Environment.GetEnvironmentVariable("STUB_PORT") & ".log")
+        Using oLog As New StreamReader(New FileStream(cLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Dim cSeen As String = oLog.ReadToEnd()
+            Assert.Contains("GET https://www.vendor.example/download/", cSeen)
+            Assert.DoesNotContain("GET http://www.vendor.example/download/", cSeen)
+        End Using
     End Sub
 
     <Fact>

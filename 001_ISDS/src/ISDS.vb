@@ -130,36 +130,37 @@ Public Class ISDS
 #Region "Načtení příchozí zprávy ze schránky"
 
     Private Function Get_ID(p_OriginID As String) As String
-        Dim v_IService As New dmInfoWebService
-        With v_IService
-            .UserAgent = ISDS_UserAgent
-            .AllowAutoRedirect = True
-            .PreAuthenticate = True
-            .Proxy = WebRequest.DefaultWebProxy
-            .Credentials = Credentials
-            .Url = SetURL(.Url)
-        End With
+        Using v_IService As New dmInfoWebService
+            With v_IService
+                .UserAgent = ISDS_UserAgent
+                .AllowAutoRedirect = True
+                .PreAuthenticate = True
+                .Proxy = WebRequest.DefaultWebProxy
+                .Credentials = Credentials
+                .Url = SetURL(.Url)
+            End With
 
-        Dim v_ListInput As New tListOfFReceivedInput
+            Dim v_ListInput As New tListOfFReceivedInput
 
-        Try
-            Dim v_ListOutput = v_IService.GetListOfReceivedMessages(v_ListInput)
-            If Not IsNothing(v_ListOutput) AndAlso
-                Not IsNothing(v_ListOutput.dmRecords) AndAlso
-                Not IsNothing(v_ListOutput.dmRecords.dmRecord) Then
-                For Each v_Rec As tRecord In v_ListOutput.dmRecords.dmRecord
-                    If v_Rec.dmAnnotation.EndsWith(p_OriginID + "]") Then
-                        Return v_Rec.dmID
-                    End If
-                Next
-            End If
-        Catch ex As System.Net.WebException
-            If DirectCast(ex.Response, System.Net.HttpWebResponse).StatusCode = HttpStatusCode.Unauthorized Then
-                Return "**** Error *****"
-            End If
-        End Try
+            Try
+                Dim v_ListOutput = v_IService.GetListOfReceivedMessages(v_ListInput)
+                If Not IsNothing(v_ListOutput) AndAlso
+                    Not IsNothing(v_ListOutput.dmRecords) AndAlso
+                    Not IsNothing(v_ListOutput.dmRecords.dmRecord) Then
+                    For Each v_Rec As tRecord In v_ListOutput.dmRecords.dmRecord
+                        If v_Rec.dmAnnotation.EndsWith(p_OriginID + "]") Then
+                            Return v_Rec.dmID
+                        End If
+                    Next
+                End If
+            Catch ex As System.Net.WebException
+                If ex.Response IsNot Nothing AndAlso DirectCast(ex.Response, System.Net.HttpWebResponse).StatusCode = HttpStatusCode.Unauthorized Then
+                    Return "**** Error *****"
+                End If
+            End Try
 
-        Return Nothing
+            Return Nothing
+        End Using
     End Function
 
     Public Function ISDS_GET_Message(p_Id As String) As String
@@ -292,7 +293,8 @@ Public Class Crypt
         memstr.Close()
         crystr.Close()
 
-        Return Text.Encoding.UTF8.GetString(plaintext).TrimEnd(ChrW(0))
+        ' Only the bytes read are text; the zero padding of the last block is trimmed.
+        Return Text.Encoding.UTF8.GetString(plaintext, 0, readBytes).TrimEnd(ChrW(0))
 
 
     End Function

@@ -93,7 +93,11 @@ Public Class frmInstall
             Try
                 ' MainModule throws for processes this helper cannot inspect, and the empty Catch
                 ' skips them.
-                If Process.MainModule.FileName = lcEXEPath Then Process.Kill()
+                ' Kill only asks for the end: the program is waited for, so that its file is free.
+                If Process.MainModule.FileName = lcEXEPath Then
+                    Process.Kill()
+                    Process.WaitForExit()
+                End If
             Catch ex As Exception
 
             End Try

@@ -306,6 +306,9 @@ Public Class frmMain
                     MessageBox.Show("Nelze stáhnout šifrovací certifikát!", My.Resources.Hlavicka, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End If
+            Else
+                MessageBox.Show("Šifrovací certifikát neexistuje!", My.Resources.Hlavicka, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
             End If
         End If
         oSIFRA = New X509Certificate2(CESTY.CESTY.AppPath + "SIFRA.CER")
@@ -319,7 +322,7 @@ Public Class frmMain
 
 
                 Dim oWEB As New WebClient
-                oWEB.DownloadFile("http://" & My.Settings.cDownloadUrl & Application.ProductName & "\INSTALL.XML", CESTY.CESTY.Temp & "Install.xml")
+                oWEB.DownloadFile("https://" & My.Settings.cDownloadUrl & Application.ProductName & "\INSTALL.XML", CESTY.CESTY.Temp & "Install.xml")
 
                 Dim oXML As New XmlDocument
                 oXML.Load(CESTY.CESTY.Temp & "Install.xml")
@@ -331,7 +334,7 @@ Public Class frmMain
                ((Val(aVerAPP(0)) = Val(aVerision(0))) AndAlso (Val(aVerAPP(1)) < Val(aVerision(1)))) OrElse _
                ((Val(aVerAPP(0)) = Val(aVerision(0))) AndAlso (Val(aVerAPP(1)) = Val(aVerision(1))) AndAlso (Val(aVerAPP(2)) < Val(aVerision(2)))) OrElse _
                ((Val(aVerAPP(0)) = Val(aVerision(0))) AndAlso (Val(aVerAPP(1)) = Val(aVerision(1))) AndAlso (Val(aVerAPP(2)) = Val(aVerision(2))) AndAlso (Val(aVerAPP(3)) < Val(aVerision(3)))) Then
-                    oWEB.DownloadFile("http://" & My.Settings.cDownloadUrl & Application.ProductName & "\__INSTALL.ZIP", CESTY.CESTY.Temp & "\__INSTALL.ZIP")
+                    oWEB.DownloadFile("https://" & My.Settings.cDownloadUrl & Application.ProductName & "\__INSTALL.ZIP", CESTY.CESTY.Temp & "\__INSTALL.ZIP")
 
                     Dim Z As New ICSharpCode.SharpZipLib.Zip.FastZip
                     Z.ExtractZip(CESTY.CESTY.Temp & "__INSTALL.ZIP", CESTY.CESTY.Temp & "INSTALL", "")
@@ -389,6 +392,7 @@ Public Class frmMain
         STORE.Open(OpenFlags.OpenExistingOnly)
 
         Dim oCERT As X509Certificate2Collection = STORE.Certificates.Find(X509FindType.FindBySerialNumber, cIDCERT, False)
+        STORE.Close()
 
         If (oCERT Is Nothing) OrElse (oCERT.Count = 0) OrElse Not CertVerify(oCERT(0)) Then
             If (cIDCERT <> "") Then
@@ -449,11 +453,14 @@ Public Class frmMain
                 End
             End If
 
-            Do While File.Exists(CESTY.CESTY.AppPath & "\PelvoVexInstall.exe")
+            ' The updater may still be ending: its file is tried again for a while, then left.
+            Dim nTry As Integer = 0
+            Do While File.Exists(CESTY.CESTY.AppPath & "\PelvoVexInstall.exe") AndAlso nTry < 20
                 Try
                     File.Delete(CESTY.CESTY.AppPath & "PelvoVexInstall.exe")
                 Catch ex As Exception
-
+                    nTry += 1
+                    Thread.Sleep(500)
                 End Try
             Loop
         End If
@@ -633,6 +640,8 @@ Public Class frmMain
 
             Dim oCERT As X509Certificate2Collection
             oCERT = X509Certificate2UI.SelectFromCollection(oGOODCERT.Certificates, "Certifikáty", "Vyberte certifikát pro podpis", X509SelectionFlag.SingleSelection)
+            STORE.Close()
+            oGOODCERT.Close()
 
             If oCERT.Count = 1 Then
                 If Date.Compare(oCERT(0).NotAfter, Now) > 0 Then

@@ -77,35 +77,40 @@ Public Class XMLPelvoVex
 
 		' The validation handler runs inside Read, so an error it flags is written out in this
 		' same pass, below the source line.
-		While oXmlReader.Read()
-			' Several nodes can share a line; LineNumber is 1-based, and each line is copied only
-			' once.
-			If mCurLine <> oXmlReader.linenumber - 1 Then
-				_Errors &= aXmlLines(oXmlReader.LineNumber - 1) & vbCrLf ' vsechny chyby
-				_ErrorsHTML &= "<SAMP style=""color:#000000""><NOBR>" & _
-					aXmlLines(oXmlReader.LineNumber - 1). _
-						Replace("<", "&lt;"). _
-						Replace(">", "&gt;"). _
-						Replace(" ", "&nbsp;") & _
-								 "</NOBR></SAMP><BR>"
-				mCurLine = oXmlReader.LineNumber - 1
-			End If
+		' The reader is closed, and the file let go, also when a document that is not well-formed
+		' stops Read.
+		Try
+			While oXmlReader.Read()
+				' Several nodes can share a line; LineNumber is 1-based, and each line is copied only
+				' once.
+				If mCurLine <> oXmlReader.linenumber - 1 Then
+					_Errors &= aXmlLines(oXmlReader.LineNumber - 1) & vbCrLf ' vsechny chyby
+					_ErrorsHTML &= "<SAMP style=""color:#000000""><NOBR>" & _
+						aXmlLines(oXmlReader.LineNumber - 1). _
+							Replace("&", "&amp;"). _
+							Replace("<", "&lt;"). _
+							Replace(">", "&gt;"). _
+							Replace(" ", "&nbsp;") & _
+									 "</NOBR></SAMP><BR>"
+					mCurLine = oXmlReader.LineNumber - 1
+				End If
 
-			If g_IsError Then
-				g_IsError = False
-				' out errors
-				_Errors &= cErrLine & vbCrLf & _
-						   _ErrorsText & vbCrLf & "********************************" & vbCrLf
-				_ErrorsHTML &= "<SAMP style=""color:#800000""><NOBR>" & _
-						 cErrLine.Replace(" ", "&nbsp;") & "</NOBR><BR><B>" & _
-						 _ErrorsText & "</B></SAMP><BR>"
-				' Resets the message for the next error block.
-				_ErrorsText = "Chyba : "
-				cErrLine = ""
-			End If
-		End While
-
-		oXmlReader.close()
+				If g_IsError Then
+					g_IsError = False
+					' out errors
+					_Errors &= cErrLine & vbCrLf & _
+							   _ErrorsText & vbCrLf & "********************************" & vbCrLf
+					_ErrorsHTML &= "<SAMP style=""color:#800000""><NOBR>" & _
+							 cErrLine.Replace(" ", "&nbsp;") & "</NOBR><BR><B>" & _
+							 System.Net.WebUtility.HtmlEncode(_ErrorsText) & "</B></SAMP><BR>"
+					' Resets the message for the next error block.
+					_ErrorsText = "Chyba : "
+					cErrLine = ""
+				End If
+			End While
+		Finally
+			oXmlReader.close()
+		End Try
 		_ErrorsHTML &= "</BODY></HTML>"
 
 		Try
@@ -158,6 +163,7 @@ Public Class XMLPelvoVex
 		oFormResize(oForm, System.EventArgs.Empty)
 		AddHandler oForm.Resize, AddressOf oFormResize
 		oForm.ShowDialog()
+		oForm.Dispose()
 
 	End Sub
 

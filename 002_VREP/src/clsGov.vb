@@ -309,7 +309,7 @@ Public Class CSSZ_VREP
     End Function
 
     Public Function CSSZ_AttributesGet(ByVal p_Xpath As String, ByVal p_Attribut As String) As String
-        Return _CSSZEnvelope.SelectSingleNode("cssz:" & p_Xpath.Replace("/", "/cssz:"), g_NameSpace).Value
+        Return _CSSZEnvelope.SelectSingleNode("cssz:" & p_Xpath.Replace("/", "/cssz:"), g_NameSpace).Attributes(p_Attribut).Value
     End Function
 
     Public Sub CSSZ_Attribute(ByVal p_Xpath As String, ByVal p_Attrinute As String, ByVal p_Value As String)

@@ -189,7 +189,7 @@ Public Class clsKOMUNIKACE
                     Return False
                 End If
                 SAVERESULT(oRESULT.SelectSingleNode("ekomunikace/session/idpodani").InnerText, False)
-                cIdPodani = cKodPojistovny & "-" & oRESULT.SelectSingleNode("ekomunikace/session/idpodani").InnerText
+                cIdPodani = oRESULT.SelectSingleNode("ekomunikace/session/idpodani").InnerText
                 Return True
             End If
         Else
@@ -202,8 +202,8 @@ Public Class clsKOMUNIKACE
             frmResult.Text = My.Resources.Hlavicka & " - výsledek"
             frmResult.BringToFront()
             frmResult.ShowDialog()
-        ElseIf IO.File.Exists(CESTY.CESTY.CommonData & "\VYSLEDKY\" & cIdPodani & ".XML") Then
-            frmResult.webRESULT.Navigate("file:\\\" & CESTY.CESTY.CommonData & "\VYSLEDKY\" & cIdPodani & ".XML")
+        ElseIf IO.File.Exists(CESTY.CESTY.CommonData & "\VYSLEDKY\" & cKodPojistovny & "-" & cIdPodani & ".XML") Then
+            frmResult.webRESULT.Navigate("file:\\\" & CESTY.CESTY.CommonData & "\VYSLEDKY\" & cKodPojistovny & "-" & cIdPodani & ".XML")
             frmResult.Text = My.Resources.Hlavicka & " - výsledek"
             frmResult.BringToFront()
             frmResult.ShowDialog()
@@ -224,6 +224,12 @@ Public Class clsKOMUNIKACE
         Catch exp As System.Security.Cryptography.CryptographicException
             cCHYBA = exp.Message
         End Try
+        ' The signer must be the portal's own certificate, not one that the signature carries.
+        For Each oSigner As System.Security.Cryptography.Pkcs.SignerInfo In signedcms.SignerInfos
+            If oSigner.Certificate IsNot Nothing AndAlso oPortalCertifikats.Find(X509FindType.FindByThumbprint, oSigner.Certificate.Thumbprint, False).Count = 0 Then
+                cCHYBA = "Odpověď není podepsána certifikátem portálu."
+            End If
+        Next
         Return cCHYBA
     End Function
     Private Shared Function JEPLATNYNAZEV(ByVal cNAZEV As String) As Boolean

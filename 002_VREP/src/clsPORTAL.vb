@@ -154,7 +154,7 @@ Public Class clsPORTAL
                                       "<cislodavky>" + ovar(1).Trim + "</cislodavky>" + Environment.NewLine + _
                                       "<typ>" + cTYPD + "</typ>" + Environment.NewLine + _
                                       "<obdobi>" + ovar(3) + ovar(2) + "</obdobi>" + Environment.NewLine + _
-                                      "<cena>" + Val(ovar(6)).ToString + "</cena>" + Environment.NewLine + _
+                                      "<cena>" + Val(ovar(6)).ToString(Globalization.CultureInfo.InvariantCulture) + "</cena>" + Environment.NewLine + _
                                       "</polozka>" + Environment.NewLine
 
                         End If
@@ -182,8 +182,9 @@ Public Class clsPORTAL
             cZADOST = cZADOST + "<Soubor Jmeno=""" + cTYP + IO.Path.GetExtension(cDATAFILE) + """ "
 
             If cTYP = "FDAVKA" Or cTYP = "VDAVKA" Then
-                ' Text batches are inserted as read; every other file goes as Base64.
-                cZADOST = cZADOST + "Format=""TEXT"">" + IO.File.ReadAllText(cDATAFILE) + "</Soubor>" + vbCrLf
+                ' Text batches, in code page 852 as _DAVKA reads them, are inserted as XML text; every
+                ' other file goes as Base64.
+                cZADOST = cZADOST + "Format=""TEXT"">" + Security.SecurityElement.Escape(IO.File.ReadAllText(cDATAFILE, System.Text.Encoding.GetEncoding(852))) + "</Soubor>" + vbCrLf
             Else
                 cZADOST = cZADOST + "Format=""BASE64"">" + Convert.ToBase64String(File.ReadAllBytes(cDATAFILE)) + "</Soubor>" + vbCrLf
             End If

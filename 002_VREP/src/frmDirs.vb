@@ -89,6 +89,7 @@ Public Class frmDirs
             ' can be added twice.
             lstBox.Items.Add(FolderBrowserDialog.SelectedPath)
             lChanged = True
+            ShowButtons()
         End If
     End Sub
 

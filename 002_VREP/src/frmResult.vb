@@ -86,9 +86,8 @@ Public Class frmResult
                 Dim xmlNamespaceManagerBody As System.Xml.XmlNamespaceManager = New System.Xml.XmlNamespaceManager(xmlDocBody.NameTable)
                 xmlNamespaceManagerBody.AddNamespace("cssz", xmlDocBody.DocumentElement.Attributes("xmlns").Value)
                 l_html += "<TR><TD width=400 valign='TOP'>Popis chyby</TD><TD><B><TABLE>"
-                ' Items are listed only when there is more than one. A single item falls through
-                ' to the Error/Text lookup below.
-                If xmlDocBody.SelectNodes("cssz:Message/cssz:Body/cssz:ProcessingResult/cssz:Details/cssz:Item", xmlNamespaceManagerBody).Count > 1 Then
+                ' Items, where there are any, are listed; without them the Error/Text lookup below.
+                If xmlDocBody.SelectNodes("cssz:Message/cssz:Body/cssz:ProcessingResult/cssz:Details/cssz:Item", xmlNamespaceManagerBody).Count > 0 Then
                     For Each xElement As Xml.XmlElement In xmlDocBody.SelectNodes("cssz:Message/cssz:Body/cssz:ProcessingResult/cssz:Details/cssz:Item", xmlNamespaceManagerBody)
                         If xElement.Attributes("result").Value <> "OK" Then
                             l_html += "<TR><TD>"
