@@ -621,7 +621,8 @@ Public Class frmSend
             lblPasword.Text = "Heslo schránky"
             cID = My.Settings.cLastISDS_IDs.Split("|")
             ' The list always ends with "|", so Split leaves a trailing empty item; stopping at
-            ' Length - 2 skips it. "A|B|" gives {"A","B",""} and adds A and B.
+            ' Length - 2 skips it. "A|B|" gives {"A","B",""} and adds A and B, to a list emptied first.
+            cmbISDS.Items.Clear()
             For nID = 0 To cID.Length - 2
                 cmbISDS.Items.Add(cID(nID))
             Next
