@@ -90,7 +90,7 @@ Public Class PortalTests
         Assert.True(File.Exists(cBatch))
     End Sub
 
-    ''' <summary>A portal's answer, its Data signed by the certificate that the test serves as the portal's.</summary>
+    ''' <summary>A portal's answer, its Data signed by the certificate that the test serves as the portal's, or by p_Signer.</summary>
     Private Shared Function Answer(p_Data As String, p_Signed As String, Optional p_Signer As X509Certificate2 = Nothing) As String
         Dim oSigned As New SignedCms(New ContentInfo(New Oid("1.2.840.113549.1.7.2"), Text.Encoding.UTF8.GetBytes(p_Signed)), True)
         oSigned.ComputeSignature(New CmsSigner(SubjectIdentifierType.IssuerAndSerialNumber, If(p_Signer, CsszTests.UserCertificate())) With {.IncludeOption = X509IncludeOption.EndCertOnly}, True)
