@@ -11,7 +11,7 @@ mkdir -p "$HOME/.config/.mono/certs/My"   # Mono's user store My, which frmMain_
 dotnet build VREP.slnx -nologo -v q || exit 1
 UPDATE=()
 if [ -n "${UPDATE_VERSION:-}" ]; then
-    for P in 002_VREP/src/VREP.vbproj 002_VREP/PelvoVexInstall/PelvoVexInstall.vbproj; do
+    for P in VREP/src/VREP.vbproj VREP/PelvoVexInstall/PelvoVexInstall.vbproj; do
         dotnet build $P -nologo -v q -p:Version=$UPDATE_VERSION -p:OutputPath="$PWD/bin/update/" || exit 1
     done
     UPDATE=(--update "download=$PWD/bin/update")

@@ -12,7 +12,7 @@ trap clean EXIT
 export TMPDIR=$RUN_HOME
 dotnet build VREP.slnx -nologo -v q || exit 1
 # The update that the vendor's stand-in offers: the same program built as a newer version.
-for P in 002_VREP/src/VREP.vbproj 002_VREP/PelvoVexInstall/PelvoVexInstall.vbproj; do
+for P in VREP/src/VREP.vbproj VREP/PelvoVexInstall/PelvoVexInstall.vbproj; do
     dotnet build $P -nologo -v q -p:Version=1.0.0.1 -p:OutputPath="$PWD/bin/update/" >/dev/null || exit 1
 done
 RUNNER=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)
