@@ -125,7 +125,7 @@ Public Class frmMain
                 aWatcher(INDX) = oW
                 oW.Path = Path.Combine(oNODE.InnerText, "VREP")
                 oW.Filter = "*.EKO"
-                AddHandler oW.Created, AddressOf CreateFile
+                AddHandler oW.Created, AddressOf Watcher_Created
 
                 Dim aFILE() As String
 
@@ -154,7 +154,7 @@ Public Class frmMain
         Next
     End Sub
 
-    Private Sub CreateFile(sender As Object, e As System.IO.FileSystemEventArgs)
+    Private Sub Watcher_Created(sender As Object, e As System.IO.FileSystemEventArgs)
 
         uiContext.Send(AddressOf ShowWind, e.FullPath)
 
@@ -327,13 +327,13 @@ Public Class frmMain
                 Dim oXML As New XmlDocument
                 oXML.Load(CESTY.CESTY.Temp & "Install.xml")
 
-                Dim aVerision() As String = oXML.SelectSingleNode("Instalation").Attributes("Version").Value.Split(".")
+                Dim aVersion() As String = oXML.SelectSingleNode("Instalation").Attributes("Version").Value.Split(".")
                 Dim aVerAPP() As String = Application.ProductVersion.Split(".")
 
-                If (Val(aVerAPP(0)) < Val(aVerision(0))) OrElse _
-               ((Val(aVerAPP(0)) = Val(aVerision(0))) AndAlso (Val(aVerAPP(1)) < Val(aVerision(1)))) OrElse _
-               ((Val(aVerAPP(0)) = Val(aVerision(0))) AndAlso (Val(aVerAPP(1)) = Val(aVerision(1))) AndAlso (Val(aVerAPP(2)) < Val(aVerision(2)))) OrElse _
-               ((Val(aVerAPP(0)) = Val(aVerision(0))) AndAlso (Val(aVerAPP(1)) = Val(aVerision(1))) AndAlso (Val(aVerAPP(2)) = Val(aVerision(2))) AndAlso (Val(aVerAPP(3)) < Val(aVerision(3)))) Then
+                If (Val(aVerAPP(0)) < Val(aVersion(0))) OrElse _
+               ((Val(aVerAPP(0)) = Val(aVersion(0))) AndAlso (Val(aVerAPP(1)) < Val(aVersion(1)))) OrElse _
+               ((Val(aVerAPP(0)) = Val(aVersion(0))) AndAlso (Val(aVerAPP(1)) = Val(aVersion(1))) AndAlso (Val(aVerAPP(2)) < Val(aVersion(2)))) OrElse _
+               ((Val(aVerAPP(0)) = Val(aVersion(0))) AndAlso (Val(aVerAPP(1)) = Val(aVersion(1))) AndAlso (Val(aVerAPP(2)) = Val(aVersion(2))) AndAlso (Val(aVerAPP(3)) < Val(aVersion(3)))) Then
                     oWEB.DownloadFile("https://" & My.Settings.cDownloadUrl & Application.ProductName & "\__INSTALL.ZIP", CESTY.CESTY.Temp & "\__INSTALL.ZIP")
 
                     Dim Z As New ICSharpCode.SharpZipLib.Zip.FastZip
@@ -564,11 +564,11 @@ Public Class frmMain
         For Each oNODE As XmlNode In _XMLApp.Nodes("App/Portal/ISDS_ID")
             _XMLApp.SetCurrentNode("App/Portal/ISDS_ID", "Id", oNODE.Attributes("Id").Value)
             If CDate(oNODE.Attributes("Time").Value) <= Now Then
-                Dim cCREDENTIONALS() As String = _Crypt.Decrypt(oNODE.Attributes("User").Value).Split("|")
-                Dim lALLRICHES As Boolean
-                lALLRICHES = (Not (oNODE.Attributes("ICO").Value = "9999910749")) And (Not (oNODE.Attributes("ICO").Value = "25369034"))
+                Dim cCREDENTIALS() As String = _Crypt.Decrypt(oNODE.Attributes("User").Value).Split("|")
+                Dim lISACTIVE As Boolean
+                lISACTIVE = (Not (oNODE.Attributes("ICO").Value = "9999910749")) And (Not (oNODE.Attributes("ICO").Value = "25369034"))
 
-                Dim oISDS As New ISDS.ISDS(cCREDENTIONALS(0), cCREDENTIONALS(1), Not lALLRICHES)
+                Dim oISDS As New ISDS.ISDS(cCREDENTIALS(0), cCREDENTIALS(1), Not lISACTIVE)
                 Dim cRESULT As String
                 cRESULT = oISDS.ISDS_Get_CSSZ_Result(oNODE.Attributes("Id").Value)
                 If IsNothing(cRESULT) Then

@@ -31,10 +31,10 @@ Public Class clsGov
             _XMLResult.Save(CESTY.CESTY.CommonData & VREP.frmMain._XMLApp.GetAttribut("Class") & "\ISDS-" & VREP.frmMain._XMLApp.GetAttribut("Id") & "\Error.xml")
             If MessageBox.Show(String.Format(My.Resources.Resources.PodaniErr, Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Number"), Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Text")), My.Resources.Resources.Hlavicka, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes Then
                 Dim _Application As String = frmMain._XMLApp.GetAttribut("Class")
-                Dim _Pom As Object = New System.Resources.ResourceManager("VREP." & My.Resources.Resources.ResourceManager.GetString(_Application), Reflection.Assembly.GetCallingAssembly).GetObject("FormHeader")
+                Dim _Hlavicka As Object = New System.Resources.ResourceManager("VREP." & My.Resources.Resources.ResourceManager.GetString(_Application), Reflection.Assembly.GetCallingAssembly).GetObject("FormHeader")
 
-                frmResult.GenerateHTML(VREP.frmMain._XMLApp.GetAttribut("Class"), "ISDS-" & VREP.frmMain._XMLApp.GetAttribut("Id"), _Pom)
-                frmResult.Text = _Pom + " - výsledek"
+                frmResult.GenerateHTML(VREP.frmMain._XMLApp.GetAttribut("Class"), "ISDS-" & VREP.frmMain._XMLApp.GetAttribut("Id"), _Hlavicka)
+                frmResult.Text = _Hlavicka + " - výsledek"
                 frmResult.webRESULT.Navigate("file:\\\" & CESTY.CESTY.CommonData & VREP.frmMain._XMLApp.GetAttribut("Class") & "\ISDS-" & VREP.frmMain._XMLApp.GetAttribut("Id") & "\Protokol.HTM")
                 frmResult.ShowDialog()
             End If
@@ -115,12 +115,12 @@ Public Class clsGov
                 _XMLResult.Save(CESTY.CESTY.CommonData & VREP.frmMain._XMLApp.GetAttribut("Class") & "\" & _CorrelationId & "\Error.xml")
             End If
             If Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Number") = "300" Then
-                Dim _Pomocny As String = Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Text")
+                Dim _TextChyby As String = Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Text")
                 ' "CorrelationID" is 13 characters, so +14 skips the word and one separator and
                 ' takes the 32 characters after it as the new id. If the word is missing,
                 ' LastIndexOf gives -1 and the cut starts at 13. A text too short for 32
                 ' characters throws here.
-                Dim _NoveID As String = _Pomocny.Substring(_Pomocny.LastIndexOf("CorrelationID") + 14, 32)
+                Dim _NoveID As String = _TextChyby.Substring(_TextChyby.LastIndexOf("CorrelationID") + 14, 32)
                 ' The move happens only when both ids stay inside the class directory and the new
                 ' folder does not exist yet, so an existing submission is never overwritten.
                 If _CorrelationIdPlatne AndAlso JeVAdresari(_Adresar, _NoveID) AndAlso Not Directory.Exists(CESTY.CESTY.CommonData & VREP.frmMain._XMLApp.GetAttribut("Class") & "\" & _NoveID) Then
@@ -142,9 +142,9 @@ Public Class clsGov
             ' folder is read for the HTML.
             If MessageBox.Show(String.Format(My.Resources.Resources.PodaniErr, Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Number"), Gov_ParamsGet("GovTalkMessage/GovTalkDetails/GovTalkErrors/Error/Text")), My.Resources.Resources.Hlavicka, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes AndAlso _CorrelationIdPlatne Then
                 Dim _Application As String = frmMain._XMLApp.GetAttribut("Class")
-                Dim _Pom As Object = New System.Resources.ResourceManager("VREP." & My.Resources.Resources.ResourceManager.GetString(_Application), Reflection.Assembly.GetCallingAssembly).GetObject("FormHeader")
-                frmResult.GenerateHTML(VREP.frmMain._XMLApp.GetAttribut("Class"), _CorrelationId, _Pom)
-                frmResult.Text = _Pom + " - výsledek"
+                Dim _Hlavicka As Object = New System.Resources.ResourceManager("VREP." & My.Resources.Resources.ResourceManager.GetString(_Application), Reflection.Assembly.GetCallingAssembly).GetObject("FormHeader")
+                frmResult.GenerateHTML(VREP.frmMain._XMLApp.GetAttribut("Class"), _CorrelationId, _Hlavicka)
+                frmResult.Text = _Hlavicka + " - výsledek"
                 frmResult.webRESULT.Navigate("file:\\\" & CESTY.CESTY.CommonData & VREP.frmMain._XMLApp.GetAttribut("Class") & "\" & _CorrelationId & "\Protokol.HTM")
                 frmResult.ShowDialog()
             End If

@@ -162,16 +162,16 @@ Public Class clsKOMUNIKACE
                     Dim oENCODING As System.Text.Encoding
                     oENCODING = System.Text.Encoding.GetEncoding("iso-8859-2")
                     cZPRAVA = oENCODING.GetString(System.Convert.FromBase64String(oRESULT.SelectSingleNode("Komunikace/Data/Soubor").InnerText))
-                    Dim xOdpovezXML As New Xml.XmlDocument
-                    xOdpovezXML.LoadXml(cResultFile)
-                    If Not JEPLATNYNAZEV(xOdpovezXML.SelectSingleNode("zprava").Attributes("id").Value) Then
-                        MessageBox.Show(xOdpovezXML.SelectSingleNode("zprava").Attributes("id").Value, My.Resources.Hlavicka & " - chybné číslo zprávy", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Dim xOdpovedXML As New Xml.XmlDocument
+                    xOdpovedXML.LoadXml(cResultFile)
+                    If Not JEPLATNYNAZEV(xOdpovedXML.SelectSingleNode("zprava").Attributes("id").Value) Then
+                        MessageBox.Show(xOdpovedXML.SelectSingleNode("zprava").Attributes("id").Value, My.Resources.Hlavicka & " - chybné číslo zprávy", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Return False
                     End If
                     If Not IO.Directory.Exists(CESTY.CESTY.CommonData & "\PROTOKOL") Then
                         IO.Directory.CreateDirectory(CESTY.CESTY.CommonData & "\PROTOKOL")
                     End If
-                    System.IO.File.WriteAllText(CESTY.CESTY.CommonData & "\PROTOKOL\" & cKodPojistovny & "-" & xOdpovezXML.SelectSingleNode("zprava").Attributes("id").Value & ".XML", cZPRAVA)
+                    System.IO.File.WriteAllText(CESTY.CESTY.CommonData & "\PROTOKOL\" & cKodPojistovny & "-" & xOdpovedXML.SelectSingleNode("zprava").Attributes("id").Value & ".XML", cZPRAVA)
                 End If
             End If
             Return True

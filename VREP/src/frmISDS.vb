@@ -8,43 +8,43 @@ Public Class frmISDS
 
     Public Function GetParam(p_FileName As String) As Boolean
         g_IniFile = p_FileName
-        Dim Zmeny() As String = IO.File.ReadAllLines(p_FileName)
+        Dim Radky() As String = IO.File.ReadAllLines(p_FileName)
         Dim lc_Pole() As String
         For B = 0 To frmMain._AdresarISDS.GetUpperBound(0)
             ' The pipe form matches on the first pass, but only when _AdresarISDS has at least one
             ' row.
-            If frmMain._AdresarISDS(B, 0) = Zmeny(0) Or Zmeny(0).Contains("|") Then
-                If Zmeny(0).Contains("|") Then
-                    lc_Pole = Zmeny(0).Split("|")
+            If frmMain._AdresarISDS(B, 0) = Radky(0) Or Radky(0).Contains("|") Then
+                If Radky(0).Contains("|") Then
+                    lc_Pole = Radky(0).Split("|")
                     g_ISDS_ID = lc_Pole(1)
                     g_ISDS_Code = lc_Pole(0)
                     lblSchranka.Text = lc_Pole(2)
                 Else
                     g_ISDS_ID = frmMain._AdresarISDS(B, 1)
-                    g_ISDS_Code = Zmeny(0)
+                    g_ISDS_Code = Radky(0)
                     lblSchranka.Text = frmMain._AdresarISDS(B, 2)
                 End If
-                If Not System.IO.File.Exists(System.IO.Path.GetDirectoryName(p_FileName) & "\" & Zmeny(1)) Then
+                If Not System.IO.File.Exists(System.IO.Path.GetDirectoryName(p_FileName) & "\" & Radky(1)) Then
                     MessageBox.Show("Neexistující příloha pro odeslání", My.Resources.HlavickaISDS, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End If
-                g_Attachement = System.IO.Path.GetDirectoryName(p_FileName) & "\" & Zmeny(1)
+                g_Attachement = System.IO.Path.GetDirectoryName(p_FileName) & "\" & Radky(1)
                 For C = 0 To frmMain._AvailableExtension.GetUpperBound(0)
                     ' The extension is compared lowercased against entries without the dot, e.g.
                     ' "Zprava.PDF" matches "pdf". No match falls back to text/plain.
                     If System.IO.Path.GetExtension(g_Attachement).ToLower = "." & frmMain._AvailableExtension(C, 0) Then
                         g_IdAttachement = frmMain._AvailableExtension(C, 1)
                         g_Anotation = ""
-                        For D = 2 To Zmeny.Length - 1
-                            g_Anotation = g_Anotation & Zmeny(D) & Environment.NewLine
+                        For D = 2 To Radky.Length - 1
+                            g_Anotation = g_Anotation & Radky(D) & Environment.NewLine
                         Next
                         Return True
                     End If
                 Next
                 g_IdAttachement = "text/plain"
                 g_Anotation = ""
-                For D = 2 To Zmeny.Length - 1
-                    g_Anotation = g_Anotation & Zmeny(D) & Environment.NewLine
+                For D = 2 To Radky.Length - 1
+                    g_Anotation = g_Anotation & Radky(D) & Environment.NewLine
                 Next
                 Return True
             End If
@@ -75,9 +75,9 @@ Public Class frmISDS
 
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         Povol(False)
-        Dim p_ISDS As New ISDS.ISDS(cmbISDS.Text, txtPasword.Text, False)
-        Dim lc_Error As String = Nothing
-        Dim návrat As String = p_ISDS.ISDS_Send_Message(g_ISDS_ID, g_Anotation, g_Attachement, g_IdAttachement, IO.Path.GetFileName(g_Attachement), lc_Error)
+        Dim lc_ISDS As New ISDS.ISDS(cmbISDS.Text, txtPasword.Text, False)
+        Dim lc_ResultID As String = Nothing
+        Dim návrat As String = lc_ISDS.ISDS_Send_Message(g_ISDS_ID, g_Anotation, g_Attachement, g_IdAttachement, IO.Path.GetFileName(g_Attachement), lc_ResultID)
         ' "9999" keeps the form open for another try, while any code other than "0000" closes it.
         If návrat = "9999" Then
             MessageBox.Show("Datová schránka neexistuje nebo je chybné heslo!", My.Resources.HlavickaISDS, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -89,19 +89,18 @@ Public Class frmISDS
             ' pipe: "b|a|" with a becomes "a|b|".
             My.Settings.cLastISDS_IDs = cmbISDS.Text & "|" & My.Settings.cLastISDS_IDs.Replace(cmbISDS.Text & "|", "")
             If My.Settings.cISDSUser = "" Then
-                My.Settings.cISDSUser = p_ISDS.ISDS_Get_User
+                My.Settings.cISDSUser = lc_ISDS.ISDS_Get_User
             End If
             If My.Settings.cSerialNumber = "" Then
                 frmMain.CheckGUID()
             End If
             My.Settings.Save()
-            ' After a successful send, lc_Error is used as the message identifier: it names the
-            ' folder and fetches the signed copy.
-            If Not IO.Directory.Exists(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_Error) Then
-                IO.Directory.CreateDirectory(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_Error)
+            ' The id of the sent message names the folder and fetches the signed copy.
+            If Not IO.Directory.Exists(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_ResultID) Then
+                IO.Directory.CreateDirectory(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_ResultID)
             End If
-            Dim návrat_S As ISDS.ISDS_Service.tSignedMessDownOutput = p_ISDS.ISDS_Get_SentMessage(lc_Error)
-            IO.File.WriteAllBytes(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_Error & "\" & "Ok.zfo", návrat_S.dmSignature)
+            Dim návrat_S As ISDS.ISDS_Service.tSignedMessDownOutput = lc_ISDS.ISDS_Get_SentMessage(lc_ResultID)
+            IO.File.WriteAllBytes(CESTY.CESTY.CommonData & g_ISDS_Code & "\" & "ISDS-" & lc_ResultID & "\" & "Ok.zfo", návrat_S.dmSignature)
             StatusLabel.Text = My.Resources.StatusProslo
             MessageBox.Show(My.Resources.PodaniOK, My.Resources.HlavickaISDS, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()

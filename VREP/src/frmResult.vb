@@ -4,7 +4,7 @@ Public Class frmResult
         webRESULT.ShowPrintDialog()
     End Sub
 
-    Private Sub RESULT_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles webRESULT.DocumentCompleted
+    Private Sub webRESULT_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles webRESULT.DocumentCompleted
         ' WriteAllText saves UTF-8 without a byte order mark, so the page's encoding is set
         ' explicitly here, and Refresh redraws it so Czech characters display correctly.
         webRESULT.Document.Encoding = "utf-8"

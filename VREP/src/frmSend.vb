@@ -182,7 +182,7 @@ Public Class frmSend
             My.Settings.Save()
         End If
     End Sub
-    Private Sub VerfifyISDS()
+    Private Sub VerifyISDS()
         ' Needs a digit, an uppercase and a lowercase letter, and 8 to 32 characters from the
         ' allowed set; ",-\." is a range from comma to dot, which covers the hyphen. "Abcdefg1"
         ' passes, "abcdefg1" fails.
@@ -284,9 +284,9 @@ Public Class frmSend
             VerifyOk()
         End If
     End Sub
-    Private Sub txtPWDCert_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPasword.TextChanged
+    Private Sub txtPasword_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPasword.TextChanged
         If radISDS.Checked Then
-            VerfifyISDS()
+            VerifyISDS()
         Else
             VerifyOk()
         End If
