@@ -25,7 +25,7 @@ Public Class ISDS
 
 #End Region
 
-#Region "Constructures"
+#Region "Constructors"
 
     Public Sub New(ByVal p_Login As String, ByVal p_Password As String, Optional p_Test As Boolean = False)
         Credentials = New System.Net.NetworkCredential(p_Login, p_Password)
@@ -203,8 +203,7 @@ Public Class ISDS
 
             Dim v_GetInput As New tIDMessInput
             v_GetInput.dmID = p_Id
-            Dim v_GetOutput = v_ISDS.SignedMessageDownload(v_GetInput)
-            Return v_GetOutput
+            Return v_ISDS.SignedMessageDownload(v_GetInput)
         End Using
     End Function
 
@@ -221,8 +220,7 @@ Public Class ISDS
 
             Dim v_GetInput As New tIDMessInput
             v_GetInput.dmID = p_Id
-            Dim v_GetOutput = v_ISDS.SignedSentMessageDownload(v_GetInput)
-            Return v_GetOutput
+            Return v_ISDS.SignedSentMessageDownload(v_GetInput)
         End Using
     End Function
 
@@ -245,23 +243,21 @@ Public Class Crypt
         ' Get the bytes of the string
         Dim Bytes() As Byte = System.Text.Encoding.UTF8.GetBytes(p_Text)
         Dim SBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(g_SKey)
-        Dim VBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(g_VKey)
+        Dim InitialVector() As Byte = System.Text.Encoding.ASCII.GetBytes(g_VKey)
         Dim pdb As Rfc2898DeriveBytes = New Rfc2898DeriveBytes(g_Hash, SBytes)
 
-        Dim v_pdb As Byte() = pdb.GetBytes(32)
         Dim v_RijndaelManaged As RijndaelManaged = New System.Security.Cryptography.RijndaelManaged()
         v_RijndaelManaged.Mode = System.Security.Cryptography.CipherMode.CBC
         v_RijndaelManaged.Padding = PaddingMode.Zeros
-        Dim EncryptionKey = v_pdb
-        Dim InitialVector = VBytes
+        Dim EncryptionKey = pdb.GetBytes(32)
 
         Dim Encryptor As ICryptoTransform = v_RijndaelManaged.CreateEncryptor(EncryptionKey, InitialVector)
         Dim encBytes() As Byte
-        Using toDecrypt As New MemoryStream
-            Using cs As New CryptoStream(toDecrypt, Encryptor, CryptoStreamMode.Write)
+        Using encStream As New MemoryStream
+            Using cs As New CryptoStream(encStream, Encryptor, CryptoStreamMode.Write)
                 cs.Write(Bytes, 0, Bytes.Length)
                 cs.FlushFinalBlock()
-                encBytes = toDecrypt.ToArray()
+                encBytes = encStream.ToArray()
                 cs.Close()
             End Using
         End Using
@@ -273,12 +269,10 @@ Public Class Crypt
         ' Get the bytes of the string
         Dim Bytes() As Byte = Convert.FromBase64String(p_Text)
         Dim SBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(g_SKey)
-        Dim VBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(g_VKey)
+        Dim InitialVector() As Byte = System.Text.Encoding.ASCII.GetBytes(g_VKey)
         Dim pdb As Rfc2898DeriveBytes = New Rfc2898DeriveBytes(g_Hash, SBytes)
 
-        Dim v_pdb As Byte() = pdb.GetBytes(32)
-        Dim EncryptionKey = v_pdb
-        Dim InitialVector = VBytes
+        Dim EncryptionKey = pdb.GetBytes(32)
 
         Dim v_RijndaelManaged As RijndaelManaged = New System.Security.Cryptography.RijndaelManaged()
         v_RijndaelManaged.Mode = System.Security.Cryptography.CipherMode.CBC

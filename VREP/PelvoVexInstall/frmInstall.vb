@@ -182,7 +182,6 @@ Public Class frmInstall
 
         txtINFO.Select(0, 0)
 
-        Dim lcProces As Diagnostics.Process = Diagnostics.Process.GetCurrentProcess
         Diagnostics.Process.Start(IO.Path.Combine(IO.Path.GetDirectoryName(Application.ExecutablePath), "Vrep.exe"))
 
     End Sub

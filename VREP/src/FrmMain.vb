@@ -338,7 +338,6 @@ Public Class frmMain
 
                     Dim Z As New ICSharpCode.SharpZipLib.Zip.FastZip
                     Z.ExtractZip(CESTY.CESTY.Temp & "__INSTALL.ZIP", CESTY.CESTY.Temp & "INSTALL", "")
-                    Z = Nothing
 
                     File.Delete(CESTY.CESTY.Temp & "__INSTALL.ZIP")
                     If Not Directory.Exists(CESTY.CESTY.AppPath & "\install") Then

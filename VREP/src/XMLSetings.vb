@@ -75,9 +75,9 @@ Public Class XMLSetings
     Dim oElementKey As XmlElement = g_XMLSettings.CreateElement(p_Key)
 
     ' Each row of p_Values is a pair: column 0 the attribute name, column 1 its value.
-    For current As Long = 0 To p_Values.GetLength(0) - 1
-      Dim oAttribute As XmlAttribute = g_XMLSettings.CreateAttribute(p_Values(CInt(current), 0))
-      oElementKey.Attributes.Append(oAttribute).Value = p_Values(CInt(current), 1)
+    For current As Integer = 0 To p_Values.GetLength(0) - 1
+      Dim oAttribute As XmlAttribute = g_XMLSettings.CreateAttribute(p_Values(current, 0))
+      oElementKey.Attributes.Append(oAttribute).Value = p_Values(current, 1)
     Next
     oElementMaster.AppendChild(oElementKey)
     CheckToUpdate(True)

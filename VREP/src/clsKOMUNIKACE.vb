@@ -7,7 +7,6 @@ Public Class clsKOMUNIKACE
     Public cResultFile As String
     Public cKodPojistovny As String
     Public oSessionXML As Xml.XmlDocument
-    Private cRESULT
     Private oPortalCertifikats As New X509Certificate2Collection
     Private cPortalUrl As String
     Private oRESULT As Xml.XmlDocument
@@ -117,9 +116,7 @@ Public Class clsKOMUNIKACE
             End If
             If oRESULT.SelectSingleNode("Komunikace/Data").Attributes("PZP_IdPodani") Is Nothing Then
                 Dim cZPRAVA As String
-                Dim bZPRAVA() As Byte
                 Dim oENCODING As System.Text.Encoding
-                bZPRAVA = System.Convert.FromBase64String(oRESULT.SelectSingleNode("Komunikace/Data/Soubor").InnerText)
                 oENCODING = System.Text.Encoding.GetEncoding("iso-8859-2")
                 cZPRAVA = oENCODING.GetString(System.Convert.FromBase64String(oRESULT.SelectSingleNode("Komunikace/Data/Soubor").InnerText))
                 Dim cPODANI As String = cZPRAVA.Substring(cZPRAVA.IndexOf("id: ") + 4)

@@ -61,10 +61,9 @@ Public Class clsPORTAL
 
         If nPortalTyp = frmSend.PORTALY.ZPMV Then
             Dim oORG As Xml.XmlNodeList = oSessionXML.SelectNodes("ekomunikace/session/faktura/orgjednotka")
-            Dim oDATA As ZPMVCR = Nothing
             Dim oDATAPOM As ZPMVCR = Nothing
 
-            oDATA = New ZPMVCR(lREGISTR, cDATAFILE, True)
+            Dim oDATA As New ZPMVCR(lREGISTR, cDATAFILE, True)
             If cPOMFILE <> "" Then
                 oDATAPOM = New ZPMVCR(lREGISTR, cPOMFILE, False)
             End If

@@ -5,7 +5,7 @@ Public Class frmPrehled
     Public _Data As DataSet
 
     Private g_Prehled As DataTable          'hlasi data s prehledem 
-    Private g_LastRow As Long               'index posledniho oznaceneho radku
+    Private g_LastRow As Integer            'index posledniho oznaceneho radku
     Private g_Color As Color                'Back color pro normalni radky
     Private g_ColorBack As Color            'Back color pro oznakovany radek
     Private g_ImageStatus As List(Of Bitmap)                       'obrazky pro graficke zobrazeni stavu
@@ -200,7 +200,7 @@ Public Class frmPrehled
                 If .CurrentRow.Index <> g_LastRow Then
                     ' The previously highlighted row is reset before the new current row is
                     ' marked.
-                    If g_LastRow >= 0 Then .Rows(CInt(g_LastRow)).DefaultCellStyle.BackColor = g_Color
+                    If g_LastRow >= 0 Then .Rows(g_LastRow).DefaultCellStyle.BackColor = g_Color
                     .CurrentRow.DefaultCellStyle.BackColor = g_ColorBack
                     g_LastRow = .CurrentRow.Index
                 End If
