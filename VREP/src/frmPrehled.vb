@@ -176,7 +176,7 @@ Public Class frmPrehled
         End If
     End Sub
 
-    Private Sub DataGrid_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles grdData.CellFormatting
+    Private Sub grdData_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles grdData.CellFormatting
         ' Only the row stored in g_LastRow gets the selection colour.
         If e.RowIndex = g_LastRow Then
             e.CellStyle.BackColor = g_ColorBack
@@ -194,7 +194,7 @@ Public Class frmPrehled
         v_Cell.ToolTipText = CStr(IIf(v_Status = 0, "Nezpracováno", IIf(v_Status = 1, "Chyba", "Přijato")))
     End Sub
 
-    Private Sub DataGrid_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdData.SelectionChanged
+    Private Sub grdData_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdData.SelectionChanged
         With CType(sender, DataGridView)
             If Not .CurrentRow Is Nothing Then
                 If .CurrentRow.Index <> g_LastRow Then
