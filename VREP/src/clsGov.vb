@@ -312,8 +312,8 @@ Public Class CSSZ_VREP
         Return _CSSZEnvelope.SelectSingleNode("cssz:" & p_Xpath.Replace("/", "/cssz:"), g_NameSpace).Attributes(p_Attribut).Value
     End Function
 
-    Public Sub CSSZ_Attribute(ByVal p_Xpath As String, ByVal p_Attrinute As String, ByVal p_Value As String)
-        _CSSZEnvelope.SelectSingleNode("cssz:" & p_Xpath.Replace("/", "/cssz:"), g_NameSpace).Attributes(p_Attrinute).Value = p_Value
+    Public Sub CSSZ_Attribute(ByVal p_Xpath As String, ByVal p_Attribute As String, ByVal p_Value As String)
+        _CSSZEnvelope.SelectSingleNode("cssz:" & p_Xpath.Replace("/", "/cssz:"), g_NameSpace).Attributes(p_Attribute).Value = p_Value
     End Sub
 
     Public Function CSSZ_Get_Elements(ByVal p_Xpath As String) As Xml.XmlElement
@@ -333,8 +333,8 @@ Public Class CSSZ_VREP
     End Function
 
     Public Function SIFRUJ_PORTAL_CSSZ(ByVal p_Certifikaty As System.Security.Cryptography.X509Certificates.X509Certificate2, ByRef p_SifrovanaData() As Byte) As Byte()
-        Dim _PKCSContetn As New System.Security.Cryptography.Pkcs.ContentInfo(p_SifrovanaData)
-        Dim _Zasifrovano As New System.Security.Cryptography.Pkcs.EnvelopedCms(_PKCSContetn)
+        Dim _PKCSContent As New System.Security.Cryptography.Pkcs.ContentInfo(p_SifrovanaData)
+        Dim _Zasifrovano As New System.Security.Cryptography.Pkcs.EnvelopedCms(_PKCSContent)
         Dim _Prijemce As New System.Security.Cryptography.Pkcs.CmsRecipient(p_Certifikaty)
         ' Only the holder of the recipient certificate's private key can decrypt.
         _Zasifrovano.Encrypt(_Prijemce)
@@ -342,10 +342,10 @@ Public Class CSSZ_VREP
     End Function
 
     Public Function PODPIS_PORTAL_CSSZ(ByVal p_Certifikaty As System.Security.Cryptography.X509Certificates.X509Certificate2, ByRef p_PodepisovanaData() As Byte) As String
-        Dim _PKCSContetn As New System.Security.Cryptography.Pkcs.ContentInfo(p_PodepisovanaData)
+        Dim _PKCSContent As New System.Security.Cryptography.Pkcs.ContentInfo(p_PodepisovanaData)
         ' Detached signature: the content is not embedded, so the verifier needs the original
         ' data.
-        Dim _Podpisano As New System.Security.Cryptography.Pkcs.SignedCms(_PKCSContetn, True)
+        Dim _Podpisano As New System.Security.Cryptography.Pkcs.SignedCms(_PKCSContent, True)
         Dim _Podepisovatel As New System.Security.Cryptography.Pkcs.CmsSigner(p_Certifikaty)
         ' silent = False lets the platform show a prompt, for example for a key PIN.
         _Podpisano.ComputeSignature(_Podepisovatel, False)

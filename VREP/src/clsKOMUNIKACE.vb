@@ -26,8 +26,8 @@ Public Class clsKOMUNIKACE
                 Dim cCERTIFIKAT As String
                 cCERTIFIKAT = System.IO.File.ReadAllText(CESTY.CESTY.Temp & "__PORTAL.PEM")
                 System.IO.File.Delete(CESTY.CESTY.Temp & "__PORTAL.PEM")
-                Dim Cod As New UTF8Encoding()
-                Dim oCert As New X509Certificate2(Cod.GetBytes(cCERTIFIKAT))
+                Dim oUTF8Encoding As New UTF8Encoding()
+                Dim oCert As New X509Certificate2(oUTF8Encoding.GetBytes(cCERTIFIKAT))
                 oPortalCertifikats = New X509Certificate2Collection(oCert)
                 'NACTENI CERTIFIKATU DO CERTIFIKATNIHO STORE
                 Dim store As New X509Store(StoreName.My, StoreLocation.CurrentUser)
@@ -45,8 +45,8 @@ Public Class clsKOMUNIKACE
                 Dim cCERTIFIKAT As String
                 cCERTIFIKAT = System.IO.File.ReadAllText(CESTY.CESTY.Temp & "__PORTAL.PEM")
                 System.IO.File.Delete(CESTY.CESTY.Temp & "__PORTAL.PEM")
-                Dim Cod As New UTF8Encoding()
-                Dim oCert As New X509Certificate2(Cod.GetBytes(cCERTIFIKAT))
+                Dim oUTF8Encoding As New UTF8Encoding()
+                Dim oCert As New X509Certificate2(oUTF8Encoding.GetBytes(cCERTIFIKAT))
                 oPortalCertifikats = New X509Certificate2Collection(oCert)
                 'NACTENI CERTIFIKATU DO CERTIFIKATNIHO STORE
                 Dim store As New X509Store(StoreName.My, StoreLocation.CurrentUser)
